@@ -1,0 +1,33 @@
+Option Explicit On 
+Imports System.Web.UI
+Imports System.Web.UI.Page
+Imports System.Web.UI.WebControls.WebControl
+Imports System.Web.UI.WebControls
+
+Partial Module Module1
+
+    Sub MYCONNADO()
+        adoconn.Open(ConnectionStr)
+    End Sub
+    ''' <summary>
+    ''' Builds the temporary table name only once per session; later calls, even with another ID,
+    ''' keep the first name. A blank ID becomes WEBREPORT.
+    ''' </summary>
+    Sub RANDOMIZE_TMP_TABLE(Optional ByVal ID As String = "")
+        If Trim(System.Web.HttpContext.Current.Session("random_table")) = "" Then
+
+            If Trim(ID) = "" Then ID = "WEBREPORT"
+
+            Randomize()
+            Randomize(Timer)
+            ' Rnd 0.25 gives 250000, so the name is TEMP_TABLE_ID & "TMP250000WEBREPORT".
+            System.Web.HttpContext.Current.Session("random_table") = Rnd() * 1000000
+            my_random_table = TEMP_TABLE_ID & "TMP" & Trim(System.Web.HttpContext.Current.Session("random_table")) & Trim(ID)
+            ' Names over 31 characters keep only their first 31.
+            If Len(my_random_table) > 31 Then
+                my_random_table = Mid(my_random_table, 1, 31)
+            End If
+        End If
+    End Sub
+
+End Module

@@ -1,0 +1,188 @@
+Option Explicit On
+
+
+Public Class WEBNEJ
+    Inherits System.Web.UI.Page
+
+#Region " Web 窗体设计器生成的代码 "
+
+    '该调用是 Web 窗体设计器所必需的。
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+    '注意: 以下占位符声明是 Web 窗体设计器所必需的。
+    '不要删除或移动它。
+    Private designerPlaceholderDeclaration As System.Object
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        '在此处放置用户代码以初始化页面
+        'CODEGEN: Web 窗体设计器要求该方法调用
+        '修改它，请使用代码编辑器。
+        InitializeComponent()
+        ' The list is rebuilt in Init, before posted values are applied, so the posted text and
+        ' selection match the fresh items. This happens before the login check below.
+        MY_LOCAHU()
+    End Sub
+
+#End Region
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        '在此处放置用户代码以初始化页面
+        ' Put user code to initialize the page here
+        If Session("jwgl_log_user") = "" Then
+            ' A missing session key also equals "" here, so visitors without a login value are
+            ' refused.
+            Response.Write("对不起,你可能是非法用户,不能直接运行本页。或者你已关闭主页窗口,请重新运行 INDEX.ASPX 登陆主页")
+            ' Response.End ends the request, so no button handler runs for them.
+            Response.End()
+        End If
+
+    End Sub
+    ''' <summary>
+    ''' Fills the list with every grade from nej, selects the last and loads it into the text box.
+    ''' An empty table leaves HU_LOAD_NAME unchanged.
+    ''' </summary>
+    Private Sub MY_LOCAHU()
+
+        On Error Resume Next
+        Dim MY_HU As New ADODB.Recordset
+
+        Me.TextBox1.Text = ""
+        Session("my_sql") = "SELECT * FROM nej"
+        Me.ListBox1.Items.Clear()
+        MYCONN()
+        ' 3, 3 are adOpenStatic and adLockOptimistic, needed for AddNew, Update and Delete.
+        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        Do While Not MY_HU.EOF
+
+            Me.ListBox1.Items.Add(MY_HU.Fields("年级").Value)
+            MY_HU.MoveNext()
+        Loop
+
+        If Me.ListBox1.Items.Count >= 1 Then
+            ListBox1.Items(ListBox1.Items.Count - 1).Selected = True
+            ' Delete works on the name kept here.
+            Session("HU_LOAD_NAME") = ListBox1.Items(ListBox1.Items.Count - 1).Value
+        End If
+
+        MY_HU.Close()
+        adoconn.Close()
+        load_hu_namedata()
+
+    End Sub
+    Private Sub load_hu_namedata()
+        Dim MY_HU As New ADODB.Recordset
+        On Error Resume Next
+        MYCONN()
+        ' Single quotes are doubled so the name cannot end the SQL string literal.
+        Session("my_sql") = "SELECT * FROM NEJ where 年级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
+        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        If Not MY_HU.EOF Then
+            Me.TextBox1.Text = MY_HU.Fields("年级").Value
+
+        End If
+        MY_HU.Close()
+        adoconn.Close()
+
+    End Sub
+
+    Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
+        Session("HU_LOAD_NAME") = Me.ListBox1.SelectedValue
+        Me.TextBox1.Text = Me.ListBox1.SelectedValue
+        Me.Label4.Text = ""
+
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        On Error Resume Next
+        Dim MY_HU As ADODB.Recordset = New ADODB.Recordset
+        ' Empty or all-space text adds nothing.
+        If Trim(Me.TextBox1.Text) = "" Then Exit Sub
+        If Me.ListBox1.Items.Count >= 1 Then
+            ListBox1.Items(ListBox1.SelectedIndex).Selected = False
+            ' Items are selected one by one while compared; a duplicate ends the sub still
+            ' selected, and others are cleared.
+            For i As Integer = 0 To ListBox1.Items.Count - 1
+                ListBox1.Items(i).Selected = True
+                If Trim(ListBox1.Items(i).Value) = Trim(Me.TextBox1.Text) Then
+                    Me.Label4.Text = Trim(Me.TextBox1.Text) & "年级已经存在"
+                    Exit Sub
+                End If
+
+                ListBox1.Items(i).Selected = False
+            Next
+
+        End If
+
+        MYCONN()
+
+
+        Session("my_sql") = "SELECT * FROM NEJ"
+        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.AddNew()
+        ' The full trimmed text is stored.
+        MY_HU.Fields("年级").Value = Trim(Me.TextBox1.Text)
+        MY_HU.Update()
+        MY_HU.Close()
+        adoconn.Close()
+        ' Reloading selects the last row returned and shows it in the text box.
+        MY_LOCAHU()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        On Error Resume Next
+        Dim MY_HU As New ADODB.Recordset
+        MYCONN()
+        Session("my_sql") = "SELECT * FROM NEJ where 年级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
+        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        If Not MY_HU.EOF Then
+            MY_HU.Fields("年级").Value = Trim(Me.TextBox1.Text)
+            MY_HU.Update()
+        End If
+        MY_HU.Close()
+        adoconn.Close()
+        MY_LOCAHU()
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        On Error Resume Next
+        Dim MY_HU As New ADODB.Recordset
+        MYCONN()
+        Session("my_sql") = "SELECT * FROM NEJ where 年级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
+        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        If Not MY_HU.EOF Then
+
+            ' 1 is adAffectCurrent: only the first matching row is deleted.
+            MY_HU.Delete(1)
+            MY_HU.Update()
+        End If
+        MY_HU.Close()
+        adoconn.Close()
+        MY_LOCAHU()
+    End Sub
+
+
+    Private Sub Page_Unload(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Unload
+
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.TextBox1.Text = Me.ListBox1.SelectedValue
+    End Sub
+
+    Private Sub LinkButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkButton1.Click
+        Response.Redirect("MYMAIN.aspx")
+
+    End Sub
+
+    Private Sub MYCONN()
+        Try
+            MYCONNADO()
+
+        Catch ex As Exception
+            ' Redirect ends the request, so no database work follows a failed connection.
+            Response.Redirect("ADOCONNERR.ASPX")
+        End Try
+    End Sub
+End Class
