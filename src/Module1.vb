@@ -6,9 +6,8 @@ Imports System.Web.UI.WebControls
 
 Partial Module Module1
 
-    Sub MYCONNADO()
-        adoconn.Open(ConnectionStr)
-    End Sub
+    Public TEMP_TABLE_ID As String
+    Public my_random_table As String
     ''' <summary>
     ''' Builds the temporary table name only once per session; later calls, even with another ID,
     ''' keep the first name. A blank ID becomes WEBREPORT.
