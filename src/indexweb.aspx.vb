@@ -256,9 +256,9 @@ Public Class indexweb
 
             encryptdllpath = MY_FILEPATH + "WINVFP.DLL"
             windllpath = MY_FILEPATH + "WINVFPDATA.DLL"
-            DecryptFile(encryptdllpath, windllpath, "CHANGEME")
 
             If Dir(encryptdllpath) <> "" Then
+                DecryptFile(encryptdllpath, windllpath, "CHANGEME")
                 WINTMP = FreeFile()
                 FileOpen(WINTMP, windllpath, OpenMode.Input)
                 Do Until EOF(WINTMP)
