@@ -1,3 +1,5 @@
+Imports System.Web.SessionState
+
 <Collection("site")>
 Public Class LoginTests
     Private ReadOnly Site As Site
@@ -16,14 +18,48 @@ Public Class LoginTests
     End Sub
 
     <Fact>
+    Public Sub RegistrationShowsTheMachineCodeAndRefusesAWrongCode()
+        Dim visitor As New Browser(Site)
+        visitor.Get("INDEX.ASPX")
+        Assert.Matches("^服务器端机器码: -?\d+$", visitor.Get("JWGLADDJUS.aspx").Text("Label2"))
+        visitor.Click("Button1", "TextBox1", "12345")
+        Assert.Contains("注册不成功", visitor.Html)
+        Assert.False(File.Exists(Path.Combine(Site.Folder, "注册码.JWGL")))
+        Assert.Equal("/INDEX.ASPX", visitor.Click("Button2").Location)
+    End Sub
+
+    <Fact>
     Public Sub LoginListsUsersAndGoesToTheMainMenu()
         Site.Query("INSERT INTO SCHOOLNAME (学校名称) VALUES ('第一中学')")
         Dim visitor As New Browser(Site)
         visitor.Get("TestLogin.aspx?list=1")
         Assert.Equal("第一中学学生信息平台登陆", visitor.Text("title"))
         Assert.Contains("<p>服务器系统操作员</p>", visitor.Html)
-        visitor.Get("TestLogin.aspx")
-        Assert.Equal(302, visitor.Status)
+        Assert.Equal(302, visitor.Get("TestLogin.aspx").Status)
         Assert.Equal("/MYMAIN.aspx", visitor.Location)
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordIsRefused()
+        Dim visitor As New Browser(Site)
+        visitor.Get("TestLogin.aspx?pwd=wrong")
+        Assert.Equal(200, visitor.Status)
+        Assert.Contains("用户密码不正确", visitor.Html)
+    End Sub
+
+    <Fact>
+    Public Sub TemporaryTableNameIsKeptForTheSessionAndCutTo31Characters()
+        HttpContext.Current = New HttpContext(New HttpRequest("", "http://localhost/", ""), New HttpResponse(New StringWriter))
+        SessionStateUtility.AddHttpSessionStateToContext(HttpContext.Current, New HttpSessionStateContainer("test", New SessionStateItemCollection, New HttpStaticObjectsCollection, 20, True, HttpCookieMode.UseCookies, SessionStateMode.InProc, False))
+        Try
+            RANDOMIZE_TMP_TABLE("AVERYLONGREPORTNAMEFORTHETEST")
+            Dim first As String = my_random_table
+            Assert.Equal(31, Len(first))
+            Assert.StartsWith("TMP", first)
+            RANDOMIZE_TMP_TABLE("OTHER")
+            Assert.Equal(first, my_random_table)
+        Finally
+            HttpContext.Current = Nothing
+        End Try
     End Sub
 End Class
