@@ -62,7 +62,7 @@ Public Class WEBNEJ
 
         If Me.ListBox1.Items.Count >= 1 Then
             ListBox1.Items(ListBox1.Items.Count - 1).Selected = True
-            ' Delete works on the name kept here.
+            ' The text box is loaded from the name kept here.
             Session("HU_LOAD_NAME") = ListBox1.Items(ListBox1.Items.Count - 1).Value
         End If
 
@@ -148,6 +148,8 @@ Public Class WEBNEJ
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         On Error Resume Next
         Dim MY_HU As New ADODB.Recordset
+        ' Page_Init has set HU_LOAD_NAME to the last item again; the picked one is the list's selection.
+        Session("HU_LOAD_NAME") = Me.ListBox1.SelectedValue
         MYCONN()
         Session("my_sql") = "SELECT * FROM NEJ where 年级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
         MY_HU.Open(Session("my_sql"), adoconn, 3, 3)

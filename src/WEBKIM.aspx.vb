@@ -157,6 +157,8 @@ Public Class WEBKIM
         Loop
 
         My_rst = New ADODB.Recordset
+        ' Page_Init has set HU_LOAD_NAME to the last item again; the picked one is the list's selection, whose columns are dropped below.
+        Session.Item("HU_LOAD_NAME") = ListBox1.SelectedValue
         Call MYCONN()
         Session.Item("my_sql") = "SELECT * FROM kim where 科目='" & Replace(Trim(Session.Item("HU_LOAD_NAME")), "'", "''") & "'"
         My_rst.Open(Session.Item("my_sql"), adoconn, 3, 3)
