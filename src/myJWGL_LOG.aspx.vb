@@ -189,7 +189,8 @@ Public Class myJWGL_LOG
         DataGrid1.DataBind()
         '刷新时必加
         Me.TextBox1.Text = DataGrid1.Items(Session("recno")).Cells(1).Text
-        Me.TextBox2.Text = DataGrid1.Items(Session("recno")).Cells(2).Text
+        ' A BoundColumn shows an empty password as &nbsp;, which is not the password.
+        Me.TextBox2.Text = Replace(DataGrid1.Items(Session("recno")).Cells(2).Text, "&nbsp;", "")
         If DataGrid1.Items(Session("recno")).Cells(3).Text = "True" Then
             Me.RadioButtonList1.SelectedValue = "T"
         Else
