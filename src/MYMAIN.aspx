@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="false" %>
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WEBJWGL20.MYMAIN" %>
 <!DOCTYPE html>
 <html>
 <head><meta charset="utf-8" /><title>主菜单</title></head>

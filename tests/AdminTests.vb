@@ -27,7 +27,7 @@ Public Class AdminTests
         For Each page As String In {"MYADDSCHOOLNAME.aspx", "NEJ.aspx", "PBJ.aspx", "WEBKIM.aspx", "myJWGL_LOG.aspx", "myhulist.aspx", "MYQS.aspx", "MYQSLIST.aspx", "MYDEYEPY.aspx", "SERVEREDIT.ASPX", "VFPDATAPATH.aspx", "INDEX.ASPX"}
             Assert.Contains("href=""" & page & """", user.Html)
         Next
-        For Each page As String In {"MYADDSCHOOLNAME.aspx", "NEJ.aspx", "PBJ.aspx", "WEBKIM.aspx", "myJWGL_LOG.aspx"}
+        For Each page As String In {"MYMAIN.aspx", "MYADDSCHOOLNAME.aspx", "NEJ.aspx", "PBJ.aspx", "WEBKIM.aspx", "myJWGL_LOG.aspx"}
             Dim stranger As New Browser(Site)
             Assert.StartsWith("对不起,你可能是非法用户", stranger.Get(page).Html)
         Next
