@@ -169,7 +169,7 @@ Public Class listdataLJSNEW3
 
 
     Private Sub LinkButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkButton1.Click
-        Response.Redirect("INDEX.aspx")
+        Response.Redirect("INDEX.ASPX")
     End Sub
     Private Sub my_load()
     End Sub

@@ -159,7 +159,7 @@ Public Class listdatahu2
     End Sub
 
     Private Sub LinkButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkButton1.Click
-        Response.Redirect("INDEX.aspx")
+        Response.Redirect("INDEX.ASPX")
     End Sub
     Private Sub my_load()
 
