@@ -21,6 +21,18 @@ Public Class TestLogin
         For i As Integer = 0 To defaults.Length - 1 Step 2
             Session(defaults(i)) = defaults(i + 1)
         Next
+        If Request("button") <> "" Then
+            ' ?button=Button4&name=N&no=X&kind=毕业生 runs the student lookup (Button5: its clear) through indexweb's own handler, then shows the boxes.
+            Dim name As New TextBox With {.Text = Request("name")}, no As New TextBox With {.Text = Request("no")}, kind As New RadioButtonList
+            kind.Items.Add(If(Request("kind"), "在校生"))
+            kind.SelectedIndex = 0
+            For Each box As Object() In {New Object() {"TextBox1", name}, New Object() {"TextBox8", no}, New Object() {"RadioButtonList1", kind}, New Object() {"Label14", New Label}}
+                SetControl(index, box(0), box(1))
+            Next
+            GetType(indexweb).GetMethod(Request("button") & "_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(index, New Object() {Nothing, EventArgs.Empty})
+            Response.Write("<span id=""name"">" & Server.HtmlEncode(name.Text) & "</span><span id=""no"">" & Server.HtmlEncode(no.Text) & "</span>")
+            Return
+        End If
         Dim users As New DropDownList, title As New Label, password As New TextBox
         SetControl(index, "DropDownList1", users)
         SetControl(index, "Label1", title)
