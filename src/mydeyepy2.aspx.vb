@@ -336,6 +336,8 @@ Public Class mydeyepy2
 
 
     Private Sub ListBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ListBox2.SelectedIndexChanged
+        ' The grid row picked for the previous pupil is no longer the one that edit and delete act on.
+        Session("MY_PISF_no1") = ""
         LOAD_HU_PI()
     End Sub
 
