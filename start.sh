@@ -10,6 +10,7 @@ FCGI_PORT=${FCGI_PORT:-$((PORT + 1))}
 [ -f "$SITE/bin/WEBJWGL20.dll" ] || dotnet build src/WEBJWGL20.vbproj -nologo -v q
 [ -f "$SITE/App_Data/jwgl.db" ] || sqlite3 "$SITE/App_Data/jwgl.db" < "$SITE/App_Data/jwgl.sql"
 RUN=$(mktemp -d)
+chmod 755 "$RUN"  # nginx workers (nobody) keep large request bodies in its temp folders
 cat > "$RUN/nginx.conf" <<CONF
 daemon off;
 pid $RUN/nginx.pid;
