@@ -1,0 +1,18 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WEBJWGL20.listdataQSnew" %>
+<!DOCTYPE html>
+<html>
+<head><meta charset="utf-8" /><title>成绩统计表</title></head>
+<body>
+<form id="Form1" runat="server">
+<h2><asp:Label ID="Label1" runat="server" /></h2>
+<p><asp:LinkButton ID="LinkButton1" runat="server" Text="首页" />
+<asp:LinkButton ID="LinkButton2" runat="server" Text="上页" />
+<asp:LinkButton ID="LinkButton3" runat="server" Text="下页" />
+<asp:LinkButton ID="LinkButton4" runat="server" Text="尾页" />
+<asp:Label ID="Label2" runat="server" Text="每页行数" /> <asp:TextBox ID="TextBox1" runat="server" />
+<asp:Label ID="Label3" runat="server" /></p>
+<asp:DataGrid ID="DataGrid1" runat="server" AutoGenerateColumns="True" />
+<p><asp:LinkButton ID="LinkButton5" runat="server" Text="返回" /></p>
+</form>
+</body>
+</html>
