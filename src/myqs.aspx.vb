@@ -60,6 +60,12 @@ Public Class myqs
         Dim Mcmdtemp As ADODB.Command
 
         Label2.Text = ""
+        Session("nejl") = Trim(DropDownList1.SelectedValue)
+        Session("pbjl") = Trim(DropDownList2.SelectedValue)
+        Session("PBX_XRY") = Trim(DropDownList3.SelectedValue)
+        Session("csl") = Trim(DropDownList4.SelectedValue)
+        Session("kgw") = Trim(DropDownList5.SelectedValue)
+        Session("kim") = Trim(DropDownList6.SelectedValue)
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM BZN WHERE 学年度='" & Session("PBX_XRY") & "'AND 班别='" & Session("nejl") & Session("pbjl") & "' AND 学期='" & Session("csl") & "'"
         restemp.Open(Session("my_sql"), adoconn, 3)
@@ -88,12 +94,6 @@ Public Class myqs
         End If
         Mcmdtemp = New ADODB.Command
         restemp1 = New ADODB.Recordset
-        Session("nejl") = Trim(DropDownList1.SelectedValue)
-        Session("pbjl") = Trim(DropDownList2.SelectedValue)
-        Session("PBX_XRY") = Trim(DropDownList3.SelectedValue)
-        Session("csl") = Trim(DropDownList4.SelectedValue)
-        Session("kgw") = Trim(DropDownList5.SelectedValue)
-        Session("kim") = Trim(DropDownList6.SelectedValue)
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM qs WHERE 学年度='" & Session("PBX_XRY") & "'AND 班别='" & Session("nejl") & Session("pbjl") & "' AND 学期='" & Session("csl") & "' AND 考试类型='" & Session("kgw") & "'"
 
