@@ -199,6 +199,14 @@ Public Class WEBQS1
         DataGrid1.DataBind()
         Label3.Text = "第 " + Session("currentpage").ToString + "页 / 共 " + pagecount.ToString + "页"
     End Sub
+    ' Mono's DataGrid gives every generated column a TextBox in the edit row whatever the data
+    ' column's ReadOnly says; this shows the read-only columns as text, which UpdateCommand reads.
+    Private Sub DataGrid1_ItemDataBound(ByVal sender As Object, ByVal e As DataGridItemEventArgs) Handles DataGrid1.ItemDataBound
+        If e.Item.ItemType <> ListItemType.EditItem Then Exit Sub
+        For i As Integer = 1 To e.Item.Cells.Count - 1
+            If CType(e.Item.DataItem, DataRowView).Row.Table.Columns(i - 1).ReadOnly Then e.Item.Cells(i).Text = CType(e.Item.Cells(i).Controls(0), TextBox).Text
+        Next
+    End Sub
     Private Sub MYCONN()
         Try
             Call MYCONNADO()
