@@ -100,10 +100,16 @@ Public Class PISFLIST
 
         With DataGrid1
             .DataSource = Sourcetable
-            .CellSpacing = CType(TextBox2.Text, Integer)
             .DataBind()
             Label3.Text = "第 " & Session("currentpage").ToString() & "页 / 共 " & pagecount.ToString() & "页(共有 " & Str(I_COUN) & "  人)"
         End With
+    End Sub
+
+    ' Mono's DataGrid cannot load back a style changed after tracking (InvalidCastException on the
+    ' next postback), so the cell spacing is set once the view state is saved, on every request.
+    Private Sub Page_SaveStateComplete(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SaveStateComplete
+        On Error Resume Next
+        DataGrid1.CellSpacing = CType(TextBox2.Text, Integer)
     End Sub
 
     Private Sub LinkButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkButton5.Click
