@@ -13,7 +13,7 @@
 <asp:LinkButton ID="LinkButton4" runat="server" Text="末页" />
 <asp:LinkButton ID="LinkButton5" runat="server" Text="返回" />
 <asp:Label ID="Label3" runat="server" /></p>
-<asp:DataGrid ID="DataGrid1" runat="server" AutoGenerateColumns="True" EnableViewState="False" />
+<asp:DataGrid ID="DataGrid1" runat="server" AutoGenerateColumns="True" />
 </form>
 </body>
 </html>
