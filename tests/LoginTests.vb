@@ -62,4 +62,18 @@ Public Class LoginTests
             HttpContext.Current = Nothing
         End Try
     End Sub
+
+    <Fact>
+    Public Sub MissingDatabaseSendsTheVisitorToTheConnectionErrorPage()
+        Dim visitor As New Browser(Site)
+        visitor.Get("TestLogin.aspx")
+        visitor.Get("PISFLIST.ASPX")
+        File.Delete(Path.Combine(Site.Folder, "App_Data", "jwgl.db"))
+        Try
+            Assert.Equal("/ADOCONNERR.ASPX", visitor.PostBack("LinkButton1", "").Location)
+            Assert.Contains("href=""INDEX.ASPX""", visitor.Follow().Html)
+        Finally
+            Site.ResetDatabase()
+        End Try
+    End Sub
 End Class
