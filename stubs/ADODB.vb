@@ -10,22 +10,16 @@ Namespace Global.ADODB
 
     Public Enum CursorTypeEnum
         adOpenUnspecified = -1
-        adOpenForwardOnly = 0
-        adOpenKeyset = 1
         adOpenDynamic = 2
         adOpenStatic = 3
     End Enum
 
     Public Enum LockTypeEnum
         adLockUnspecified = -1
-        adLockReadOnly = 1
-        adLockPessimistic = 2
         adLockOptimistic = 3
-        adLockBatchOptimistic = 4
     End Enum
 
     Public Enum CursorLocationEnum
-        adUseServer = 2
         adUseClient = 3
     End Enum
 
@@ -158,7 +152,7 @@ Namespace Global.ADODB
         Default Public ReadOnly Property Item(ByVal Index As Object) As Field
             Get
                 Dim columns As DataColumnCollection = Owner.Table.Columns
-                Dim column As DataColumn = If(TypeOf Index Is String, columns(Trim(Index)), columns(CInt(Index)))
+                Dim column As DataColumn = columns(Trim(Index))
                 If column Is Nothing OrElse column.ColumnName = RowIdColumn Then Throw New IndexOutOfRangeException("No field " & Index)
                 Return New Field(Owner, column)
             End Get
