@@ -71,7 +71,9 @@ Public Class LoginTests
         File.Delete(Path.Combine(Site.Folder, "App_Data", "jwgl.db"))
         Try
             Assert.Equal("/ADOCONNERR.ASPX", visitor.PostBack("LinkButton1", "").Location)
-            Assert.Contains("href=""INDEX.ASPX""", visitor.Follow().Html)
+            Dim errorPage = visitor.Follow().Html
+            Assert.Contains("远程数据库或主机已关闭；或者网络不通；或者数据库未设置完全共享。", errorPage)
+            Assert.Contains("href=""INDEX.ASPX""", errorPage)
         Finally
             Site.ResetDatabase()
         End Try
