@@ -207,6 +207,16 @@ Public Class WEBQS1
             If CType(e.Item.DataItem, DataRowView).Row.Table.Columns(i - 1).ReadOnly Then e.Item.Cells(i).Text = CType(e.Item.Cells(i).Controls(0), TextBox).Text
         Next
     End Sub
+    ' Rebuilt from view state without a bind, Mono's DataGrid puts an empty TextBox back into those
+    ' cells, which then hides their text: drop it again before the page renders.
+    Private Sub DataGrid1_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.PreRender
+        For Each item As DataGridItem In DataGrid1.Items
+            If item.ItemType <> ListItemType.EditItem Then Continue For
+            For Each cell As TableCell In item.Cells
+                If cell.Text <> "" Then cell.Controls.Clear()
+            Next
+        Next
+    End Sub
     Private Sub MYCONN()
         Try
             Call MYCONNADO()

@@ -119,6 +119,7 @@ Public Class ScoreTests
         Assert.Equal("第 1页 / 共 2页", visitor.Text("Label3"))
         visitor.Click("Button3")
         Assert.Equal("第 1页 / 共 2页", visitor.Text("Label3"))
+        Assert.Equal({"学生1", "2020000001"}, visitor.Grid("DataGrid1")(1).Skip(2).Take(2).ToArray())
         visitor.Click("Button5")
         Assert.Equal("第 2页 / 共 2页", visitor.Text("Label3"))
     End Sub
