@@ -18,13 +18,14 @@ Public Class Site
     Private ReadOnly Server As Process
 
     Public Sub New()
-        Dim repo As String = Path.GetDirectoryName(GetType(Site).Assembly.Location)
+        Dim testBin As String = Path.GetDirectoryName(GetType(Site).Assembly.Location)
+        Dim repo As String = testBin
         Do Until File.Exists(Path.Combine(repo, "start.sh"))
             repo = Path.GetDirectoryName(repo.TrimEnd("/"c))
         Loop
         Folder = Path.Combine(Path.GetTempPath(), "webjwgl20-" & Guid.NewGuid().ToString("N"))
         CopyFolder(Path.Combine(repo, "src"), Folder)
-        For Each dll As String In Directory.GetFiles(Path.GetDirectoryName(GetType(Site).Assembly.Location), "*.dll")
+        For Each dll As String In Directory.GetFiles(testBin, "*.dll")
             File.Copy(dll, Path.Combine(Folder, "bin", Path.GetFileName(dll)), True)
         Next
         File.Copy(Path.Combine(repo, "tests", "TestLogin.aspx"), Path.Combine(Folder, "TestLogin.aspx"))
