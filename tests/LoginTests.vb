@@ -21,7 +21,7 @@ Public Class LoginTests
     Public Sub RegistrationShowsTheMachineCodeAndRefusesAWrongCode()
         Dim visitor As New Browser(Site)
         visitor.Get("INDEX.ASPX")
-        Assert.Matches("^服务器端机器码: -?\d+$", visitor.Get("JWGLADDJUS.aspx").Text("Label2"))
+        Assert.Matches("^服务器端机器码: [ -]\d+$", visitor.Get("JWGLADDJUS.aspx").Text("Label2"))
         visitor.Click("Button1", "TextBox1", "12345")
         Assert.Contains("注册不成功", visitor.Html)
         Assert.False(File.Exists(Path.Combine(Site.Folder, "注册码.JWGL")))
