@@ -184,10 +184,13 @@ Namespace Global.ADODB
                 TableName = simple.Groups(1).Value
                 sql = Regex.Replace(sql, "^\s*SELECT\s", "SELECT " & TableName & ".rowid AS " & RowIdColumn & ", ", RegexOptions.IgnoreCase)
             End If
-            Table = New DataTable
+            ' As in ADO, a failed Open leaves the recordset closed.
+            Table = Nothing
+            Dim loaded As New DataTable
             Using sqliteCmd As SqliteCommand = cmd.MakeCommand(sql), reader As SqliteDataReader = sqliteCmd.ExecuteReader()
-                Table.Load(reader)
+                loaded.Load(reader)
             End Using
+            Table = loaded
             For Each column As DataColumn In Table.Columns
                 column.ReadOnly = False
                 column.AllowDBNull = True
@@ -197,6 +200,12 @@ Namespace Global.ADODB
             Position = 0
             Added = Nothing
         End Sub
+
+        Public ReadOnly Property State() As ObjectStateEnum
+            Get
+                Return If(Table Is Nothing, ObjectStateEnum.adStateClosed, ObjectStateEnum.adStateOpen)
+            End Get
+        End Property
 
         Public ReadOnly Property EOF() As Boolean
             Get
@@ -247,6 +256,10 @@ Namespace Global.ADODB
                 Else
                     Write("INSERT INTO " & BaseTable() & " (" & String.Join(", ", names) & ") VALUES (" & String.Join(", ", names.ConvertAll(Function(n) "?")) & ")", values.ToArray())
                 End If
+                ' The new row keeps its rowid, so that the next added row does not clash with it.
+                Using lastId As New SqliteCommand("SELECT last_insert_rowid()", Connection.Sqlite)
+                    Added(RowIdColumn) = lastId.ExecuteScalar()
+                End Using
                 Table.Rows.Add(Added)
                 Position = Table.Rows.Count - 1
                 Added = Nothing
