@@ -129,6 +129,9 @@ Public Class listdataLJSNEW3
         MYCONN()
 
         your_recordset.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If your_recordset.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         ' Only the first matching row is shown.
         If Not your_recordset.EOF Then
             HUTEXT1.Text = your_recordset.Fields.Item("学号").Value

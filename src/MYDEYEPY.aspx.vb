@@ -88,6 +88,9 @@ Public Class mydeyepy
         Session("my_sql") = "SELECT * FROM NEJ"
         DropDownList1.Items.Clear()
         mym_rst.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If mym_rst.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While mym_rst.EOF = False
             DropDownList1.Items.Add(Trim(mym_rst.Fields("年级").Value))
             mym_rst.MoveNext()
@@ -96,6 +99,7 @@ Public Class mydeyepy
         Session("my_sql") = "SELECT * FROM PBJ"
         DropDownList2.Items.Clear()
         mym_rst.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        If mym_rst.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While mym_rst.EOF = False
             DropDownList2.Items.Add(Trim(mym_rst.Fields("班级").Value))
             mym_rst.MoveNext()

@@ -106,6 +106,9 @@ Public Class mydeyepy1
         Session("my_sql") = "SELECT * FROM HU where 班别='" & SqlText(Session("nejl")) & SqlText(Session("pbjl")) & "' AND (学籍变动= '' OR 学籍变动='入' OR 学籍变动='复') "
         ListBox2.Items.Clear()
         MY_BJN_rs.Open(Session("my_sql"), adoconn, 3, 3)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If MY_BJN_rs.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do Until MY_BJN_rs.EOF
             ListBox2.Items.Add(Trim(MY_BJN_rs.Fields("学号").Value) & "  " & Trim(MY_BJN_rs.Fields("姓名").Value))
             MY_BJN_rs.MoveNext()
@@ -337,6 +340,7 @@ Public Class mydeyepy1
         Session("my_sql") = "SELECT * FROM pisf where 类型='" & MY_PISF_MEM & "'"
         ListBox1.Items.Clear()
         MY_BJN_rs.Open(Session("my_sql"), adoconn, 3, 3)
+        If MY_BJN_rs.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do Until MY_BJN_rs.EOF
             ListBox1.Items.Add(Trim(MY_BJN_rs.Fields("词汇").Value))
             MY_BJN_rs.MoveNext()

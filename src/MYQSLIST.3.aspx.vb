@@ -246,6 +246,7 @@ Public Class listdataQSnewview
         myadp.Fill(my_dataset)
 
         MYCONNSET.Close()
+        If Err.Number <> 0 Then ADOCONNERRCHAR = "远程数据库或主机已关闭；或者网络不通；或者数据库未设置完全共享。" : Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Dim MY_oreder As String
         Dim mytot1, mytot2, mytot3, mytot4 As Double
         Dim myyy1 As Integer

@@ -1,8 +1,14 @@
 Module Module1
     ''' <summary>
-    ''' One connection object is shared by every page and request in the application.
+    ''' Each request has a connection object of its own, kept with the request, so that one request
+    ''' cannot close or reconfigure the connection that another is using.
     ''' </summary>
-    Public adoconn As ADODB.Connection = New ADODB.Connection
+    Public ReadOnly Property adoconn() As ADODB.Connection
+        Get
+            If HttpContext.Current.Items("adoconn") Is Nothing Then HttpContext.Current.Items("adoconn") = New ADODB.Connection
+            Return HttpContext.Current.Items("adoconn")
+        End Get
+    End Property
     Public connid As String
     Public MYID As Object
     Public VFPvsSQL As Boolean = True
@@ -31,6 +37,8 @@ Module Module1
             If adoconn.State = ADODB.ObjectStateEnum.adStateOpen Then
                 adoconn.Close()
             End If
+            ' The caller's MYCONN sends the visitor to ADOCONNERR.ASPX.
+            Throw
         End Try
     End Sub
 End Module

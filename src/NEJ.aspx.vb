@@ -54,6 +54,9 @@ Public Class WEBNEJ
         MYCONN()
         ' 3, 3 are adOpenStatic and adLockOptimistic, needed for AddNew, Update and Delete.
         MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If MY_HU.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do While Not MY_HU.EOF
 
             Me.ListBox1.Items.Add(MY_HU.Fields("年级").Value)

@@ -44,6 +44,9 @@ Public Class WEBKIM
         ListBox1.Items.Clear()
         Call MYCONN()
         My_rst.Open(Session.Item("my_sql"), adoconn, 3, 3)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If My_rst.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do While My_rst.EOF = False
             ListBox1.Items.Add(My_rst.Fields("科目").Value)
             My_rst.MoveNext()

@@ -334,6 +334,9 @@ Public Class indexweb
         Session("my_sql") = "SELECT * FROM JWGL_LOG where 用户名='" + Replace(Trim(DropDownList1.SelectedValue), "'", "''") + "' and 密码='" + Replace(Trim(TextBox2.Text), "'", "''") + "'"
         Call MYCONN()
         reckim.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If reckim.State = ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         If Not reckim.EOF Then
             Session("jwgl_log_tf") = reckim.Fields("使用权限").Value
             Session("jwgl_log_user") = reckim.Fields("用户名").Value
@@ -342,6 +345,7 @@ Public Class indexweb
             reckim.Close()
             Session("my_sql") = "SELECT * FROM KIM"
             reckim.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            If reckim.State = ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
             Do While Not reckim.EOF
                 Session(Trim(reckim.Fields("科目").Value)) = True
                 reckim.MoveNext()

@@ -75,6 +75,9 @@ Public Class mydeyepy2
         Session("my_sql") = "SELECT * FROM HU where 班别='" & SqlText(Session("nejl")) & SqlText(Session("pbjl")) & "' AND (学籍变动= '' OR 学籍变动='入' OR 学籍变动='复') "
         Me.ListBox2.Items.Clear()
         adors.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If adors.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do While Not adors.EOF
             ' The item format, 学号 followed by two spaces and then 姓名, is what the Mid calls in
             ' ADD_PI_Click and LOAD_HU_PI take apart.

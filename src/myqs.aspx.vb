@@ -79,6 +79,9 @@ Public Class myqs
         II = 1
         Session("my_sql") = "SELECT * FROM kim"
         restemp.Open(Session("my_sql"), adoconn, 3, 3)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If restemp.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Dim knLike As String, cOrder As String
         While (Not restemp.EOF)
             knLike = knLike & Trim(restemp.Fields("科目").Value)
@@ -114,6 +117,7 @@ Public Class myqs
         restemp.Open(Mcmdtemp, , 2, 3)
         orderkscj = "SELECT * FROM hu where 班别='" & Session("nejl") & Session("pbjl") & "' AND (学籍变动=' ' OR 学籍变动='入' OR 学籍变动='复')" & cOrder
         restemp1.Open(orderkscj, adoconn, 3)
+        If restemp1.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While Not restemp1.EOF
             restemp.AddNew()
             restemp.Fields("学号").Value = restemp1.Fields("学号").Value
@@ -183,6 +187,7 @@ Public Class myqs
         Session("my_sql") = "SELECT * FROM nej"
         DropDownList1.Items.Clear()
         restemp.Open(Session("my_sql"), adoconn, 3, 3)
+        If restemp.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While Not restemp.EOF
             DropDownList1.Items.Add(Trim(restemp.Fields("年级").Value))
             restemp.MoveNext()
@@ -191,6 +196,7 @@ Public Class myqs
         Session("my_sql") = "SELECT * FROM pbj"
         DropDownList2.Items.Clear()
         restemp.Open(Session("my_sql"), adoconn, 3, 3)
+        If restemp.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While Not restemp.EOF
             DropDownList2.Items.Add(Trim(restemp.Fields("班级").Value))
             restemp.MoveNext()
@@ -199,6 +205,7 @@ Public Class myqs
         Session("my_sql") = "SELECT * FROM kim"
         DropDownList6.Items.Clear()
         restemp.Open(Session("my_sql"), adoconn, 3, 3)
+        If restemp.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While Not restemp.EOF
             DropDownList6.Items.Add(Trim(restemp.Fields("科目").Value))
             restemp.MoveNext()

@@ -117,6 +117,9 @@ Public Class myqslist
         DropDownList1.Items.Clear()
 
         ADOSC_RECORDB.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
+        ' a redirect under On Error Resume Next does not end the request on Mono).
+        If ADOSC_RECORDB.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do While ADOSC_RECORDB.EOF = False
             DropDownList1.Items.Add(Trim(ADOSC_RECORDB.Fields("年级").Value))
             ADOSC_RECORDB.MoveNext()
@@ -126,6 +129,7 @@ Public Class myqslist
         Session("my_sql") = "SELECT * FROM PBJ"
         DropDownList2.Items.Clear()
         ADOSC_RECORDB.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        If ADOSC_RECORDB.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do While ADOSC_RECORDB.EOF = False
             DropDownList2.Items.Add(Trim(ADOSC_RECORDB.Fields("班级").Value))
             ADOSC_RECORDB.MoveNext()
@@ -134,6 +138,7 @@ Public Class myqslist
         DropDownList2.SelectedValue = Session("pbjl")
         Session("my_sql") = "SELECT * FROM KIM"
         ADOSC_RECORDB.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        If ADOSC_RECORDB.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do While ADOSC_RECORDB.EOF = False
             CheckBoxList1.Items.Add(Trim(ADOSC_RECORDB.Fields("科目").Value))
             CheckBoxList1.Items(CheckBoxList1.Items.Count - 1).Selected = Session(Trim(ADOSC_RECORDB.Fields("科目").Value))

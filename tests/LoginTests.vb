@@ -74,8 +74,34 @@ Public Class LoginTests
             Dim errorPage = visitor.Follow().Html
             Assert.Contains("远程数据库或主机已关闭；或者网络不通；或者数据库未设置完全共享。", errorPage)
             Assert.Contains("href=""INDEX.ASPX""", errorPage)
+            ' A page that opens the connection through MYCONNADO is sent there too.
+            Assert.Equal("/ADOCONNERR.ASPX", New Browser(Site).Get("TestLogin.aspx").Get("MYADDSCHOOLNAME.aspx").Location)
         Finally
             Site.ResetDatabase()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub AFailingQuerySendsTheVisitorToTheConnectionErrorPage()
+        Dim visitor As Browser = New Browser(Site).Get("TestLogin.aspx")
+        Site.Query("DROP TABLE NEJ")
+        Site.Query("DROP TABLE HU")
+        For Each page As String In {"MYDEYEPY.aspx", "MYQSLIST.aspx", "MYDEYEPY2.aspx"}
+            Assert.Equal("/ADOCONNERR.ASPX", visitor.Get(page).Location)
+        Next
+        Site.Query("DROP TABLE JWGL_LOG")
+        Assert.Equal("/ADOCONNERR.ASPX", New Browser(Site).Get("TestLogin.aspx").Location)
+    End Sub
+
+    <Fact>
+    Public Sub VisitorsAtTheSameTimeEachHaveTheirOwnConnection()
+        Site.Query("INSERT INTO NEJ (年级) VALUES ('初一')")
+        Dim visitors As New List(Of Browser)
+        For i As Integer = 1 To 8
+            visitors.Add(New Browser(Site).Get("TestLogin.aspx"))
+        Next
+        For round As Integer = 1 To 5
+            Assert.All(visitors.AsParallel().Select(Function(v) v.Get("NEJ.aspx")).ToList(), Sub(v) Assert.Equal("初一", v.Value("TextBox1")))
+        Next
     End Sub
 End Class
