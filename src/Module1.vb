@@ -29,4 +29,14 @@ Partial Module Module1
         End If
     End Sub
 
+    ''' <summary>
+    ''' What JWGL_LOG keeps in place of a user's password: a PBKDF2 hash salted with the user name,
+    ''' 20 characters long, so that the password itself is stored and shown nowhere.
+    ''' </summary>
+    Function PasswordHash(ByVal user As String, ByVal password As String) As String
+        Using pbkdf2 As New System.Security.Cryptography.Rfc2898DeriveBytes(password, System.Text.Encoding.UTF8.GetBytes("JWGL_LOG" & user), 10000)
+            Return Convert.ToBase64String(pbkdf2.GetBytes(15))
+        End Using
+    End Function
+
 End Module

@@ -331,7 +331,8 @@ Public Class indexweb
         Dim reckim As New ADODB.Recordset
         Dim MSG As String
 
-        Session("my_sql") = "SELECT * FROM JWGL_LOG where 用户名='" + Replace(Trim(DropDownList1.SelectedValue), "'", "''") + "' and 密码='" + Replace(Trim(TextBox2.Text), "'", "''") + "'"
+        ' JWGL_LOG keeps the password's hash, which has no quote in it.
+        Session("my_sql") = "SELECT * FROM JWGL_LOG where 用户名='" + Replace(Trim(DropDownList1.SelectedValue), "'", "''") + "' and 密码='" + PasswordHash(Trim(DropDownList1.SelectedValue), Trim(TextBox2.Text)) + "'"
         Call MYCONN()
         reckim.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
         ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for

@@ -9,7 +9,6 @@
 <Columns>
 <asp:ButtonColumn CommandName="Select" Text="选择" />
 <asp:BoundColumn DataField="用户名" HeaderText="用户名" />
-<asp:BoundColumn DataField="密码" HeaderText="密码" />
 <asp:BoundColumn DataField="使用权限" HeaderText="使用权限" />
 </Columns>
 </asp:DataGrid>

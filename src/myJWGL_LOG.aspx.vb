@@ -85,7 +85,7 @@ Public Class myJWGL_LOG
             myrds.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             myrds.AddNew()
             myrds.Fields("用户名").Value = Trim(Me.TextBox1.Text)
-            myrds.Fields("密码").Value = Trim(Me.TextBox2.Text)
+            myrds.Fields("密码").Value = PasswordHash(Trim(Me.TextBox1.Text), Trim(Me.TextBox2.Text))
             If RadioButtonList1.SelectedValue = "T" Then
                 myrds.Fields("使用权限").Value = True
             Else
@@ -97,7 +97,8 @@ Public Class myJWGL_LOG
             Session("my_sql") = "SELECT * FROM JWGL_LOG WHERE 用户名='" & Replace(CStr(Session("HU_LOAD_NAME1")), "'", "''") & "'"
             myrds.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             If myrds.EOF = False Then
-                myrds.Fields("密码").Value = Trim(Me.TextBox2.Text)
+                ' The password is not shown, so an empty box keeps the stored one.
+                If Trim(Me.TextBox2.Text) <> "" Then myrds.Fields("密码").Value = PasswordHash(Trim(myrds.Fields("用户名").Value), Trim(Me.TextBox2.Text))
                 If RadioButtonList1.SelectedValue = "T" Then
                     myrds.Fields("使用权限").Value = True
                 Else
@@ -161,7 +162,7 @@ Public Class myJWGL_LOG
     End Sub
     Private Sub MY_GRIDLOCA()
         '在DataGrid刷新时，必须加入指令页，以便翻页时作用
-        Session("my_sql") = "SELECT 用户名,密码,使用权限 FROM JWGL_LOG "
+        Session("my_sql") = "SELECT 用户名,使用权限 FROM JWGL_LOG "
         DataGrid1.Visible = True
         Dim mydst As DataSet
         Dim myDA As New OleDb.OleDbDataAdapter
@@ -182,16 +183,18 @@ Public Class myJWGL_LOG
         myOleConn.Close()
         DataGrid1.DataSource = mydst
         DataGrid1.DataMember = "qs"
-        If Session("recno") > DataGrid1.Items.Count Then
+        ' The picked row may be gone (the last row deleted): the first row is picked then.
+        If Session("recno") >= mydst.Tables("qs").Rows.Count Then
             Session("recno") = 0
         End If
         DataGrid1.SelectedIndex = Session("recno")
         DataGrid1.DataBind()
+        If DataGrid1.Items.Count = 0 Then Exit Sub
         '刷新时必加
         Me.TextBox1.Text = DataGrid1.Items(Session("recno")).Cells(1).Text
-        ' A BoundColumn shows an empty password as &nbsp;, which is not the password.
-        Me.TextBox2.Text = Replace(DataGrid1.Items(Session("recno")).Cells(2).Text, "&nbsp;", "")
-        If DataGrid1.Items(Session("recno")).Cells(3).Text = "True" Then
+        ' The grid does not show passwords; the box is for a new one.
+        Me.TextBox2.Text = ""
+        If DataGrid1.Items(Session("recno")).Cells(2).Text = "True" Then
             Me.RadioButtonList1.SelectedValue = "T"
         Else
             Me.RadioButtonList1.SelectedValue = "F"

@@ -27,7 +27,7 @@ Public Class AdminTests
         For Each page As String In {"MYADDSCHOOLNAME.aspx", "NEJ.aspx", "PBJ.aspx", "WEBKIM.aspx", "myJWGL_LOG.aspx", "myhulist.aspx", "MYQS.aspx", "MYQSLIST.aspx", "MYDEYEPY.aspx", "SERVEREDIT.ASPX", "VFPDATAPATH.aspx", "INDEX.ASPX"}
             Assert.Contains("href=""" & page & """", user.Html)
         Next
-        For Each page As String In {"MYMAIN.aspx", "MYADDSCHOOLNAME.aspx", "NEJ.aspx", "PBJ.aspx", "WEBKIM.aspx", "myJWGL_LOG.aspx"}
+        For Each page As String In {"MYMAIN.aspx", "MYADDSCHOOLNAME.aspx", "NEJ.aspx", "PBJ.aspx", "WEBKIM.aspx", "myJWGL_LOG.aspx", "VFPDATAPATH.aspx"}
             Dim stranger As New Browser(Site)
             Assert.StartsWith("对不起,你可能是非法用户", stranger.Get(page).Html)
         Next
@@ -154,16 +154,23 @@ Public Class AdminTests
     Public Sub UsersAreListedPickedAddedEditedAndDeleted()
         Site.Query("INSERT INTO JWGL_LOG (用户名, 密码, 使用权限) VALUES ('张老师', 'abc', 0)")
         Dim user As Browser = LoggedIn("myJWGL_LOG.aspx")
-        Assert.Equal({"", "用户名", "密码", "使用权限"}, user.Grid("DataGrid1")(0))
-        Assert.Equal({"选择", "张老师", "abc", "False"}, user.Grid("DataGrid1")(2))
+        ' Passwords are neither shown nor kept: JWGL_LOG holds their hashes, which the login checks.
+        Assert.Equal({"", "用户名", "使用权限"}, user.Grid("DataGrid1")(0))
+        Assert.Equal({"选择", "张老师", "False"}, user.Grid("DataGrid1")(2))
         user.PostBack(RowTarget(user, 1), "")
-        Assert.Equal({"张老师", "abc", "F"}, {user.Value("TextBox1"), user.Value("TextBox2"), user.Value("RadioButtonList1")})
+        Assert.Equal({"张老师", "", "F"}, {user.Value("TextBox1"), user.Value("TextBox2"), user.Value("RadioButtonList1")})
         user.Click("EDIT_PI").Click("SAVE_PI", "TextBox2", "xyz", "RadioButtonList1", "T")
-        Assert.Equal(New Object() {"xyz", True}, Site.Query("SELECT 密码, 使用权限 FROM JWGL_LOG WHERE 用户名 = '张老师'").Rows(0).ItemArray)
+        Assert.Equal(True, Site.Scalar("SELECT 使用权限 FROM JWGL_LOG WHERE 用户名 = '张老师'"))
+        Assert.DoesNotContain("xyz", Site.Scalar("SELECT 密码 FROM JWGL_LOG WHERE 用户名 = '张老师'").ToString())
+        user.Click("EDIT_PI").Click("SAVE_PI", "RadioButtonList1", "F")
+        Assert.Equal("/MYMAIN.aspx", New Browser(Site).Get("TestLogin.aspx?user=张老师&pwd=xyz").Location)
         user.Click("ADD_PI").Click("SAVE_PI", "TextBox1", "李老师", "TextBox2", "123", "RadioButtonList1", "F")
-        Assert.Equal({"选择", "李老师", "123", "False"}, user.Grid("DataGrid1")(3))
+        Assert.Equal({"选择", "李老师", "False"}, user.Grid("DataGrid1")(3))
+        Assert.Equal("/MYMAIN.aspx", New Browser(Site).Get("TestLogin.aspx?user=李老师&pwd=123").Location)
+        ' With the last row deleted, the first one is shown.
         user.PostBack(RowTarget(user, 2), "").Click("DEL_PI")
         Assert.Equal(3, user.Grid("DataGrid1").Count)
+        Assert.Equal("服务器系统操作员", user.Value("TextBox1"))
         Assert.Equal("服务器系统操作员,张老师", Site.Scalar("SELECT group_concat(用户名) FROM JWGL_LOG"))
     End Sub
 
@@ -173,8 +180,9 @@ Public Class AdminTests
         Assert.Equal("", user.Value("TextBox2"))
         user.PostBack(RowTarget(user, 0), "").Click("DEL_PI")
         Assert.Contains("服务器系统操作员用户不能删除", user.Html)
+        Dim kept As Object = Site.Scalar("SELECT 密码 FROM JWGL_LOG")
         user.Get("myJWGL_LOG.aspx").Click("EDIT_PI").Click("SAVE_PI", "RadioButtonList1", "T")
-        Assert.Equal("", Site.Scalar("SELECT 密码 FROM JWGL_LOG"))
+        Assert.Equal(kept, Site.Scalar("SELECT 密码 FROM JWGL_LOG"))
         user.Click("ADD_PI")
         Assert.Matches("name=""ADD_PI""[^>]*disabled", user.Html)
         user.Click("SAVE_PI", "TextBox1", "服务器系统操作员", "TextBox2", "1")
@@ -184,6 +192,8 @@ Public Class AdminTests
         Assert.DoesNotMatch("name=""(ADD_PI|EDIT_PI|DEL_PI)""[^>]*disabled", user.Html)
         Assert.Matches("name=""SAVE_PI""[^>]*disabled", user.Html)
         Assert.Matches("name=""CLEA_PI""[^>]*disabled", user.Html)
+        Site.Query("DELETE FROM JWGL_LOG")
+        Assert.Equal({"", "用户名", "使用权限"}, user.Get("myJWGL_LOG.aspx").Grid("DataGrid1").Single())
     End Sub
 
     <Fact>
@@ -201,10 +211,10 @@ Public Class AdminTests
         Finally
             File.WriteAllText(settings, kept)
         End Try
-        Dim vfp As Browser = New Browser(Site).Get("VFPDATAPATH.aspx").Click("Button1", "TextBox1", " /data/vfp/ ")
+        Dim vfp As Browser = LoggedIn("VFPDATAPATH.aspx").Click("Button1", "TextBox1", " /data/vfp/ ")
         Assert.Contains("VFP教务管理数据库路径已存盘", vfp.Html)
         Assert.Equal({"/data/vfp/"}, File.ReadAllLines(Path.Combine(Site.Folder, "VFPserver.txt")))
-        Assert.Equal("/data/vfp/", New Browser(Site).Get("VFPDATAPATH.aspx").Click("Button2").Value("TextBox1"))
+        Assert.Equal("/data/vfp/", LoggedIn("VFPDATAPATH.aspx").Click("Button2").Value("TextBox1"))
     End Sub
 
     <Fact>

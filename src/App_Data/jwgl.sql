@@ -7,7 +7,8 @@ CREATE TABLE JWGL_LOG (
     使用权限 bit
 );
 
-INSERT INTO JWGL_LOG (用户名, 密码, 使用权限) VALUES ('服务器系统操作员', '', 1);
+-- 密码 holds PasswordHash(用户名, password) (Module1.vb); the operator's password is empty.
+INSERT INTO JWGL_LOG (用户名, 密码, 使用权限) VALUES ('服务器系统操作员', 'EIIc35yoReexHukjg/Bz', 1);
 
 CREATE TABLE SCHOOLNAME (
     学校代码 bigint,
