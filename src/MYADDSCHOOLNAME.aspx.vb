@@ -97,7 +97,7 @@ Public Class WebForm11
         adocmd.Execute()
         adoconn.Close()
         '写执行后的语句
-        Response.Output.Write("新增数据成功")
+        If Err.Number <> 0 Then Response.Output.Write("新增数据失败") Else Response.Output.Write("新增数据成功")
 
     End Sub
 
@@ -140,8 +140,9 @@ Public Class WebForm11
             adors.Fields("学校地址").Value = Trim(TextBox5.Text)
             adors.Fields("学校网址").Value = Trim(TextBox6.Text)
             adors.Fields("电子邮箱").Value = Trim(TextBox7.Text)
-            adors.Update()
-            Response.Output.Write("数据成功更新")
+            ' A value the row does not take (a code that is no number) writes nothing.
+            If Err.Number = 0 Then adors.Update()
+            If Err.Number <> 0 Then Response.Output.Write("数据更新失败") Else Response.Output.Write("数据成功更新")
         Else
             ' An empty table has no row to update, so a new record must be added with Button1.
             Response.Output.Write("数据更新失败")

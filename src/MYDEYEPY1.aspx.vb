@@ -215,6 +215,8 @@ Public Class mydeyepy1
 
         End If
         adoconn.Close()
+        ' A record that could not be stored keeps Save and Clear, and the add or edit, for another try.
+        If Err.Number <> 0 Then Response.Write("数据保存失败") : Exit Sub
         ADD_PI.Enabled = False
         EDIT_PI.Enabled = True
         SAVE_PI.Enabled = False

@@ -118,6 +118,7 @@ Public Class WEBNEJ
 
         End If
 
+        Err.Clear()
         MYCONN()
 
 
@@ -129,6 +130,7 @@ Public Class WEBNEJ
         MY_HU.Update()
         MY_HU.Close()
         adoconn.Close()
+        If Err.Number <> 0 Then Me.Label4.Text = Trim(Me.TextBox1.Text) & "年级添加失败"
         ' Reloading selects the last row returned and shows it in the text box.
         MY_LOCAHU()
     End Sub

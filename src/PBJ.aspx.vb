@@ -108,10 +108,11 @@ Public Class WEBPBJ
         If Me.ListBox1.Items.Count >= 1 Then
             ListBox1.Items(ListBox1.SelectedIndex).Selected = False
             ' Each item is selected while it is compared, so a duplicate is left selected when the
-            ' sub exits; non-matching items are cleared again.
+            ' sub exits; non-matching items are cleared again. The four characters that would be
+            ' stored are compared.
             For i As Integer = 0 To ListBox1.Items.Count - 1
                 ListBox1.Items(i).Selected = True
-                If Trim(ListBox1.Items(i).Value) = Trim(Me.TextBox1.Text) Then
+                If Trim(ListBox1.Items(i).Value) = Mid(Trim(Me.TextBox1.Text), 1, 4) Then
                     Me.Label4.Text = Trim(Me.TextBox1.Text) & "班号已经存在"
                     Exit Sub
                 End If

@@ -94,7 +94,8 @@ Public Class WEBKIM
             ListBox1.Items(ListBox1.SelectedIndex).Selected = False
             For i = 0 To ListBox1.Items.Count - 1
                 ListBox1.Items(i).Selected = True
-                If Trim(ListBox1.Items(i).Value) = Trim(TextBox1.Text) Then
+                ' The two characters that would be stored are compared.
+                If Trim(ListBox1.Items(i).Value) = Mid(Trim(TextBox1.Text), 1, 2) Then
                     Label4.Text = Trim(TextBox1.Text) & "科目已经存在"
                     Exit Sub
                 Else
@@ -104,6 +105,7 @@ Public Class WEBKIM
         End If
 
         My_rst = New ADODB.Recordset
+        Err.Clear()
         Call MYCONN()
         Session.Item("my_sql") = "SELECT * FROM kim "
         My_rst.Open(Session.Item("my_sql"), adoconn, 3, 3)
@@ -125,7 +127,7 @@ Public Class WEBKIM
         Session.Item("my_sql") = "ALTER TABLE LYZJW ADD  " & QuoteColumnName(Mid(Trim(TextBox1.Text), 1, 2) & "优") & " float (8) null"
         My_rst = adoconn.Execute(Session.Item("my_sql"))
         Call adoconn.Close()
-        Label4.Text = Trim(TextBox1.Text) & "科目已经创建!"
+        If Err.Number <> 0 Then Label4.Text = Trim(TextBox1.Text) & "科目创建失败: " & Err.Description Else Label4.Text = Trim(TextBox1.Text) & "科目已经创建!"
         Call MY_LOCAHU()
     End Sub
 
@@ -160,6 +162,7 @@ Public Class WEBKIM
         Loop
 
         My_rst = New ADODB.Recordset
+        Err.Clear()
         ' Page_Init has set HU_LOAD_NAME to the last item again; the picked one is the list's selection, whose columns are dropped below.
         Session.Item("HU_LOAD_NAME") = ListBox1.SelectedValue
         Call MYCONN()
@@ -184,7 +187,7 @@ Public Class WEBKIM
         Session.Item("my_sql") = "ALTER TABLE LYZJW DROP COLUMN " & QuoteColumnName(Mid(Trim(ListBox1.SelectedValue), 1, 2) & "优")
         My_rst = adoconn.Execute(Session.Item("my_sql"))
         Call adoconn.Close()
-        Label4.Text = Trim(ListBox1.SelectedValue) & "科目已经删除!"
+        If Err.Number <> 0 Then Label4.Text = Trim(ListBox1.SelectedValue) & "科目删除失败: " & Err.Description Else Label4.Text = Trim(ListBox1.SelectedValue) & "科目已经删除!"
         Call MY_LOCAHU()
     End Sub
 

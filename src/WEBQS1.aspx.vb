@@ -102,6 +102,11 @@ Public Class WEBQS1
         Dim siva As TextBox
         siva = CType(e.Item.Cells(1).Controls(0), TextBox)
         ka = Convert.ToDouble(siva.Text)
+        ' An empty score or one that is no number writes nothing; the row stays open, as on cancel.
+        If Err.Number <> 0 Then
+            DataGrid1_CancelCommand(source, e)
+            Exit Sub
+        End If
         txm = Trim(e.Item.Cells(2).Text)
         txh = Trim(e.Item.Cells(3).Text)
         tzzj = Trim(e.Item.Cells(4).Text)

@@ -109,6 +109,7 @@ Public Class myqs
         End If
         restemp1.Close()
         adoconn.Close()
+        Err.Clear()
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM qs"
         Mcmdtemp.CommandText = Session("my_sql")
@@ -146,6 +147,7 @@ Public Class myqs
         restemp1.Close()
         restemp.Close()
         adoconn.Close()
+        If Err.Number <> 0 Then Label2.Text = Session("PBX_XRY") & "学年度" & Session("csl") & Session("nejl") & Session("pbjl") & Session("kgw") & "成绩数据创建失败: " & Err.Description : Exit Sub
         Label2.Text = Session("PBX_XRY") & "学年度" & Session("csl") & Session("nejl") & Session("pbjl") & Session("kgw") & "成绩数据成功创建"
     End Sub
 

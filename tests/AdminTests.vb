@@ -53,6 +53,9 @@ Public Class AdminTests
     <Fact>
     Public Sub SchoolCodeIsANumberOfAtMostElevenDigitsAndUpdateNeedsARow()
         Dim user As Browser = LoggedIn("MYADDSCHOOLNAME.aspx")
+        Site.Query("CREATE TRIGGER refuse BEFORE INSERT ON SCHOOLNAME BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        Assert.Contains("新增数据失败", user.Click("Button1", "TextBox1", "1", "TextBox2", "第一中学").Html)
+        Site.Query("DROP TRIGGER refuse")
         user.Click("Button2", "TextBox1", "1", "TextBox2", "第一中学")
         Assert.Contains("数据更新失败", user.Html)
         Assert.Equal(0L, Site.Scalar("SELECT COUNT(*) FROM SCHOOLNAME"))
@@ -63,6 +66,9 @@ Public Class AdminTests
         Assert.Contains("学校代码超过11位", user.Html)
         user.Click("Button2", "TextBox1", "12345678901", "TextBox2", "改名")
         Assert.Equal(New Object() {12345678901L, "改名", 2L, "第二中学"}, Site.Query("SELECT a.学校代码, a.学校名称, b.学校代码, b.学校名称 FROM SCHOOLNAME a, SCHOOLNAME b WHERE a.rowid < b.rowid").Rows(0).ItemArray)
+        ' A code that is no number is refused, and nothing of the form is written.
+        Assert.Contains("数据更新失败", user.Click("Button2", "TextBox1", "abc", "TextBox2", "又改名").Html)
+        Assert.Equal("改名", Site.Scalar("SELECT 学校名称 FROM SCHOOLNAME ORDER BY rowid"))
     End Sub
 
     <Fact>
@@ -87,6 +93,7 @@ Public Class AdminTests
         user.Click("Button1", "TextBox1", " (12)班 ")
         Assert.Equal({"(1)", "(12)"}, user.Options("ListBox1"))
         Assert.Equal("(12)", user.Value("TextBox1"))
+        Assert.Equal("(12)x班号已经存在", user.Click("Button1", "TextBox1", "(12)x").Text("Label4"))
         user.PostBack("ListBox1", "", "ListBox1", "(1)").Click("Button2")
         Assert.Equal({"(12)"}, user.Options("ListBox1"))
         Assert.Equal("(12)", Site.Scalar("SELECT group_concat(班级) FROM PBJ"))
@@ -100,6 +107,8 @@ Public Class AdminTests
         Assert.Equal("初一年级已经存在", user.Text("Label4"))
         user.Click("Button1", "TextBox1", "  ")
         Assert.Equal(1L, Site.Scalar("SELECT COUNT(*) FROM NEJ"))
+        Site.Query("CREATE TRIGGER refuse BEFORE INSERT ON NEJ BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        Assert.Equal("初二年级添加失败", user.Click("Button1", "TextBox1", "初二").Text("Label4"))
         user.Get("PBJ.aspx").Click("Button1", "TextBox1", "(1)")
         Assert.Equal("(1)班号已经存在", user.Text("Label4"))
         user.Click("Button1", "TextBox1", "")
@@ -118,6 +127,7 @@ Public Class AdminTests
     Public Sub SubjectIsAddedWithItsScoreColumnsAndDeleted()
         Dim user As Browser = LoggedIn("WEBKIM.aspx").Click("Button1", "TextBox1", "信息技术")
         Assert.Equal("信息技术科目已经创建!", user.Text("Label4"))
+        Assert.Equal("信息科学科目已经存在", user.Click("Button1", "TextBox1", "信息科学").Text("Label4"))
         user.Click("Button1", "TextBox1", "书法")
         Assert.Equal({"信息", "书法"}, user.Options("ListBox1").GetRange(15, 2))
         Assert.Equal(1L, Site.Scalar("SELECT COUNT(*) FROM KIM WHERE 科目 = '信息'"))
@@ -148,6 +158,8 @@ Public Class AdminTests
         user.Click("Button1", "TextBox1", "数学")
         Assert.Equal("数学科目已经存在", user.Text("Label4"))
         Assert.Equal(15L, Site.Scalar("SELECT COUNT(*) FROM KIM"))
+        Site.Query("ALTER TABLE LJS_QS ADD 书法 float")
+        Assert.StartsWith("书法科目创建失败", user.Click("Button1", "TextBox1", "书法").Text("Label4"))
     End Sub
 
     <Fact>

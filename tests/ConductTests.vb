@@ -111,6 +111,12 @@ Public Class ConductTests
         Assert.Equal(0L, Site.Scalar("SELECT COUNT(*) FROM HU_PI"))
         Assert.Equal("", page.Value("TextBox7"))
         Assert.Equal("ADD_PI", Actions(page))
+
+        ' A comment that the database refuses is reported, and the form stays ready to save it.
+        Site.Query("CREATE TRIGGER refuse BEFORE INSERT ON HU_PI BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        page.Click("ADD_PI").Click("SAVE_PI", "TextBox7", "再写")
+        Assert.Contains("数据保存失败", page.Html)
+        Assert.Equal("SAVE_PI CLEA_PI", Actions(page))
     End Sub
 
     <Fact>

@@ -79,6 +79,9 @@ Public Class ScoreTests
         visitor.Click("Button2", choice)
         Assert.Equal(Year & "学年度第二学期初三(2)期末成绩数据已经创建", visitor.Text("Label2"))
         Assert.Equal(3L, Site.Scalar("SELECT COUNT(*) FROM QS"))
+        Site.Query("CREATE TRIGGER refuse BEFORE INSERT ON QS BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        choice(7) = "中段"
+        Assert.StartsWith(Year & "学年度第二学期初三(2)中段成绩数据创建失败", visitor.Click("Button2", choice).Text("Label2"))
     End Sub
 
     <Fact>
@@ -99,6 +102,12 @@ Public Class ScoreTests
         Dim box As String = Regex.Match(visitor.Html, "<input[^>]*name=""(DataGrid1[^""]+)""").Groups(1).Value
         visitor.PostBack(Link(visitor, "更新"), "", box, "88.5")
         Assert.Equal(88.5, Site.Scalar("SELECT 数学 FROM QS WHERE 学号 = '2020000001'"))
+        ' An empty score writes nothing and keeps the row open.
+        Site.Query("UPDATE QS SET 数学 = 70 WHERE 学号 = '2020000002'")
+        box = Regex.Match(visitor.Html, "<input[^>]*name=""(DataGrid1[^""]+)""").Groups(1).Value
+        visitor.PostBack(Link(visitor, "更新"), "", box, "")
+        Assert.Equal(70.0, Site.Scalar("SELECT 数学 FROM QS WHERE 学号 = '2020000002'"))
+        Site.Query("UPDATE QS SET 数学 = 0 WHERE 学号 = '2020000002'")
         Assert.Equal("学生2", visitor.Grid("DataGrid1")(2)(2))
         Assert.Equal("更新 取消", visitor.Grid("DataGrid1")(2)(0).Replace(ChrW(160), " "))
         ' Cancel keeps the row open and writes nothing.
