@@ -87,9 +87,9 @@ Public Class listdataQSnew
             Tx = mmk("总分")
         Next
 
-        ' The page size comes from the posted text box, so the user can change it. Zero here would
-        ' make the division below fail.
-        pagesize = TextBox1.Text
+        ' The page size comes from the posted text box, so the user can change it; a size below 1
+        ' or no number keeps the 5 set in Init.
+        If Val(TextBox1.Text) >= 1 Then pagesize = Val(TextBox1.Text) Else TextBox1.Text = pagesize
         maxrec = my_dataset.Tables("qs").Rows.Count '获得总数
         I_COUN = maxrec
         ' With 23 rows and page size 5 this gives 4 pages, and the remainder line below raises it
@@ -106,6 +106,8 @@ Public Class listdataQSnew
         On Error Resume Next
 
         Dim mkg As DataTable = my_dataset.Tables("qs").Clone
+        ' A page past the last one (the size or the rows changed) shows the last page.
+        If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         '显示当前页和转到当前页来
         Dim Iflg As Integer
         ' The last page runs to maxrec because it may be short. Other pages end at pagesize ×

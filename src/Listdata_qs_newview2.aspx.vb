@@ -46,6 +46,8 @@ Public Class listdataQSnewview2
         Dim DT1 As DataTable, MR1 As DataRow
         Dim I As Integer, K As Integer, Ti As Integer, myview As DataView
         DT1 = my_dataset.Tables("qs").Clone
+        ' A page past the last one (the size or the rows changed) shows the last page.
+        If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         If Session("currentpage") = pagecount Then
             IT = maxrec
         Else
@@ -307,8 +309,8 @@ Public Class listdataQSnewview2
         End With
 
         ' Page_Init sets 30 before posted values load, so a size the user typed in TextBox1 takes
-        ' effect here.
-        pagesize = CInt(Me.TextBox1.Text)
+        ' effect here; a size below 1 or no number keeps the 30.
+        If Val(Me.TextBox1.Text) >= 1 Then pagesize = Val(Me.TextBox1.Text) Else Me.TextBox1.Text = pagesize
         maxrec = MYDIVE.Count
         I_COUN = maxrec
         ' Ceiling division with a minimum of one page. With 65 rows and 30 per page this gives 2 +

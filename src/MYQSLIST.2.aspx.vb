@@ -65,6 +65,8 @@ Public Class listdataQSnewview1
         tableiew = my_dataset.Tables("qs").Clone
         Dim m As Integer
 
+        ' A page past the last one (the size or the rows changed) shows the last page.
+        If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         ' Only the last page ends at maxrec; for example, page 2 at 30 per page covers rows 30 to
         ' 59.
         If (Session("currentpage") = pagecount) Then
@@ -161,9 +163,8 @@ Public Class listdataQSnewview1
             .AllowNew = False
         End With
 
-        ' A non-numeric size makes this conversion throw, and a size of zero makes the division
-        ' below throw.
-        pagesize = TextBox1.Text
+        ' A size below 1 or no number keeps the 30 set in Init.
+        If Val(TextBox1.Text) >= 1 Then pagesize = Val(TextBox1.Text) Else TextBox1.Text = pagesize
         maxrec = MYDIVE.Count
         I_COUN = maxrec
         ' Rounds up: 65 records at 30 per page gives 2, plus 1 for the remainder, so 3 pages.

@@ -54,6 +54,8 @@ Public Class listdataQSnewview
         Dim MY_TABLE As DataTable
         MY_TABLE = my_dataset.Tables("qs").Clone
         Dim MAXDD As Integer
+        ' A page past the last one (the size or the rows changed) shows the last page.
+        If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         ' Only the last page stops at maxrec. Other pages end at pagesize * currentpage, so page 2
         ' at 30 per page shows rows 30 to 59.
         If Session("currentpage") = pagecount Then
@@ -407,8 +409,8 @@ Public Class listdataQSnewview
 
 
         ' Posted form data is loaded after Page_Init, so on a postback this reads the size the
-        ' user entered, not the 30 set there.
-        pagesize = TextBox1.Text
+        ' user entered, not the 30 set there; a size below 1 or no number keeps the 30.
+        If Val(TextBox1.Text) >= 1 Then pagesize = Val(TextBox1.Text) Else TextBox1.Text = pagesize
         maxrec = MYDIVE.Count
         I_COUN = maxrec
         ' The page count is maxrec / pagesize rounded up, with a minimum of 1. Example: 65 rows at

@@ -72,7 +72,8 @@ Public Class PISFLIST
         End Try
 
         MYCONNSET.Close()
-        pagesize = CType(TextBox1.Text, Integer)
+        ' A size below 1 or no number keeps the 5 set in Init.
+        If Val(TextBox1.Text) >= 1 Then pagesize = Val(TextBox1.Text) Else TextBox1.Text = pagesize
         maxrec = my_dataset.Tables("qs").Rows.Count
         I_COUN = maxrec
         pagecount = maxrec \ pagesize
@@ -89,6 +90,8 @@ Public Class PISFLIST
         Dim line, dropcount As Integer
         Dim Sourcetable As DataTable
         Sourcetable = my_dataset.Tables("qs").Clone
+        ' A page past the last one (the size or the rows changed) shows the last page.
+        If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         If Session("currentpage") = pagecount Then
             dropcount = maxrec
         Else

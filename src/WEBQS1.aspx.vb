@@ -66,7 +66,8 @@ Public Class WEBQS1
         my_dataset = New DataSet("qs")
         myadp.Fill(my_dataset)
         MYCONNSET.Close()
-        pagesize = CInt(TextBox1.Text)
+        ' A size below 1 or no number keeps the 5 set in Init.
+        If Val(TextBox1.Text) >= 1 Then pagesize = Val(TextBox1.Text) Else TextBox1.Text = pagesize
         maxrec = my_dataset.Tables("qs").Rows.Count
         ' Example: 12 rows with a page size of 5 gives 12 \ 5 = 2, and the remainder of 2 adds a
         ' third page. Zero to 4 rows gives one page.
@@ -181,6 +182,8 @@ Public Class WEBQS1
         On Error Resume Next
         ' Clone copies only the columns, so the page table starts empty.
         Dim dataT As DataTable = my_dataset.Tables("qs").Clone()
+        ' A page past the last one (the size or the rows changed) shows the last page.
+        If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         ' The last page stops at maxrec, and other pages stop at pagesize * currentpage. For
         ' example, page 2 with a size of 5 imports rows 5 to 9.
         If Session("currentpage") = pagecount Then

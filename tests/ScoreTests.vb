@@ -249,6 +249,10 @@ Public Class ScoreTests
             Assert.StartsWith("第2页/共3页", shown())
             visitor.PostBack("LinkButton4", "", "TextBox1", "10")
             Assert.Equal("第7页/共7页 " & If(button = "Button4", "学生60", "2020000060") & " 5", shown())
+            ' A size that is no number of at least 1 keeps the page's own (5 or 30).
+            Dim five As Boolean = button = "Button2" OrElse button = "Button4"
+            visitor.PostBack("LinkButton1", "", "TextBox1", "0")
+            Assert.Equal(If(five, "第1页/共13页 ", "第1页/共3页 ") & If(button = "Button4", "学生00", "2020000000") & If(five, " 5", " 30"), shown())
             Assert.Equal("/MYQSLIST.aspx", visitor.PostBack("LinkButton5", "").Location)
         Next
     End Sub
