@@ -71,7 +71,7 @@ Public Class listdataQSnew
             Dim mmk As DataRow = my_dataset.Tables("qs").Rows(Co)
             ' Ties are found only against the previous row, so rows must arrive sorted by 总分.
             ' Ranks skip after a tie: scores 90, 90, 85 give 1, 1, 3.
-            If Tx = mmk("总分") Then
+            If Co > 0 AndAlso Tx = mmk("总分") Then
                 JS = JS + 1
                 NN = NN
             Else

@@ -156,9 +156,10 @@ Public Class listdataQSnewview2
             kc = 0
             ' The subject list is read as two-character column names, one every three characters.
             ' A list of length 8 gives k = 1, 4, 7, which is three subjects. An empty list leaves
-            ' the total at 0 and 均分 unset.
+            ' the total at 0 and 均分 unset. A score not entered (a subject added after the sheet
+            ' was made) counts 0.
             For k = 1 To Len(Session("MY_hu_sql")) Step 3
-                zf = zf + Convert.ToDouble(my_dataset.Tables("qs").Rows(n)(Mid(Session("MY_hu_sql"), k, 2)))
+                zf = zf + Val(Convert.ToString(my_dataset.Tables("qs").Rows(n)(Mid(Session("MY_hu_sql"), k, 2)), Globalization.CultureInfo.InvariantCulture))
                 kc = kc + 1
             Next k
             my_dataset.Tables("qs").Rows(n)("总分") = zf
@@ -179,7 +180,7 @@ Public Class listdataQSnewview2
         ' distinct total skips ahead, so totals 90, 90, 85 get ranks 1, 1, 3. The rank is written
         ' through the view into the underlying row.
         For k = 0 To MYDIVE.Count - 1
-            If temp = Convert.ToDouble(MYDIVE(k)("总分")) Then
+            If k > 0 AndAlso temp = Convert.ToDouble(MYDIVE(k)("总分")) Then
                 u = u + 1
             Else
                 mys = mys + u
@@ -194,7 +195,7 @@ Public Class listdataQSnewview2
             mys = 0
             temp = 0
             For k = 0 To MYDIVE.Count - 1
-                If temp = Convert.ToDouble(MYDIVE(k)("总分")) Then
+                If k > 0 AndAlso temp = Convert.ToDouble(MYDIVE(k)("总分")) Then
                     u = u + 1
                 Else
                     mys = mys + u
@@ -209,7 +210,7 @@ Public Class listdataQSnewview2
             zf = 0
             kc = 0
             For k = 1 To Len(Session("MY_hu_sql")) Step 3
-                zf = zf + Convert.ToDouble(myset_comp.Tables("qs").Rows(n)(Mid(Session("MY_hu_sql"), k, 2)))
+                zf = zf + Val(Convert.ToString(myset_comp.Tables("qs").Rows(n)(Mid(Session("MY_hu_sql"), k, 2)), Globalization.CultureInfo.InvariantCulture))
                 kc = kc + 1
             Next k
             myset_comp.Tables("qs").Rows(n)("总分") = zf
@@ -231,7 +232,7 @@ Public Class listdataQSnewview2
         mys = 0
         temp = 0
         For k = 0 To myview_comp2.Count - 1
-            If temp = Convert.ToDouble(myview_comp2(k)("总分")) Then
+            If k > 0 AndAlso temp = Convert.ToDouble(myview_comp2(k)("总分")) Then
                 u = u + 1
             Else
                 mys = mys + u
@@ -247,7 +248,7 @@ Public Class listdataQSnewview2
             mys = 0
             temp = 0
             For k = 0 To myview_comp2.Count - 1
-                If temp = Convert.ToDouble(myview_comp2(k)("总分")) Then
+                If k > 0 AndAlso temp = Convert.ToDouble(myview_comp2(k)("总分")) Then
                     u = u + 1
                 Else
                     mys = mys + u

@@ -278,6 +278,8 @@ Public Class listdataQSnewview
                         ' rounded, so results run from 100 to 900. Example: mean 70, spread 10 and
                         ' raw 85 give z 1.5 and a score of 650.
                         mytot4 = ((System.Convert.ToDouble(my_dataset.Tables("qs").Rows(mytot).Item(Mid(Session("MY_hu_sql"), myjili, 2))) - mytot2) / mytot3)
+                        ' With no spread (every score the same) every score is at the mean: z is 0.
+                        If mytot3 = 0 Then mytot4 = 0
                         If mytot4 > 4 Then mytot4 = 4
                         If mytot4 < -4 Then mytot4 = -4
                         my_dataset.Tables("qs").Rows(mytot).Item(Mid(Session("MY_hu_sql"), myjili, 2)) = Math.Round(mytot4 * 100 + 500, 0)
@@ -323,6 +325,7 @@ Public Class listdataQSnewview
                     mytot3 = Math.Sqrt(mytot3 / my_dataset.Tables("qs").Rows.Count)
                     For mytot = 0 To my_dataset.Tables("qs").Rows.Count - 1
                         mytot4 = ((System.Convert.ToDouble(my_dataset.Tables("qs").Rows(mytot).Item("总分")) - mytot2) / mytot3)
+                        If mytot3 = 0 Then mytot4 = 0
                         If mytot4 > 4 Then mytot4 = 4
                         If mytot4 < -4 Then mytot4 = -4
                         my_dataset.Tables("qs").Rows(mytot).Item("总分") = Math.Round(mytot4 * 100 + 500, 0)
@@ -350,7 +353,7 @@ Public Class listdataQSnewview
         ' Competition ranking on the view sorted by 总分 descending: tied totals share a rank and
         ' the next distinct total skips ahead. Example: 300, 280, 280, 250 rank 1, 2, 2, 4.
         For myiii = 0 To MYDIVE.Count - 1
-            If oldcc = MYDIVE.Item(myiii).Item("总分") Then
+            If myiii > 0 AndAlso oldcc = MYDIVE.Item(myiii).Item("总分") Then
                 MYCC = MYCC + 1
                 I_jiming = I_jiming
             Else
@@ -371,7 +374,7 @@ Public Class listdataQSnewview
             I_banming = 0
             oldcc = 0
             For myiii = 0 To MYDIVE.Count - 1
-                If oldcc = MYDIVE.Item(myiii).Item("总分") Then
+                If myiii > 0 AndAlso oldcc = MYDIVE.Item(myiii).Item("总分") Then
                     MYCC = MYCC + 1
                     I_jiming = I_jiming
                 Else

@@ -165,6 +165,10 @@ Public Class ScoreTests
         Assert.Equal("高 900 520 861 0 1", standard(0))
         Assert.Equal("中2 480 520 500 0 2", standard.Single(Function(r) r.StartsWith("中2 ")))
         Assert.Equal("低 480 100 139 0 26", standard(25))
+        ' A subject that everyone scored the same has no spread: every standard score is 500.
+        Site.Query("UPDATE QS SET 数学 = 60")
+        standard = Rows(visitor.PostBack("LinkButton1", ""), "姓名", "语文", "数学", "总分", "级名")
+        Assert.Equal({"高 900 500 900 1", "低 480 500 480 2"}, {standard(0), standard.Single(Function(r) r.StartsWith("低 "))})
     End Sub
 
     <Fact>
@@ -223,6 +227,8 @@ Public Class ScoreTests
         Assert.Equal({"乙", "甲", "丙"}, Rows(visitor, "姓名").ToArray())
         visitor.PostBack("RadioButtonList1", "", "RadioButtonList1", "总分")
         Assert.Equal({"乙", "丙", "甲"}, Rows(visitor, "姓名").ToArray())
+        ' A ticked subject with no scores entered (英语) counts 0.
+        Assert.Equal({"270", "300", "280"}, Rows(Report("Button6", "Dropdownlist8", "期末", "CheckBoxList1$3", "英语"), "总分").ToArray())
     End Sub
 
     <Fact>
