@@ -65,6 +65,8 @@ Public Class myqslist
                 TJ = TJ + 1
             End If
         Next
+        ' With no subject ticked there is no report: the page stays, as Button4 does for 全级.
+        If TJ = 1 Then Exit Sub
         Dim MY_CBH As String
 
         MY_CBH = Session("nejl") & Session("pbjl")
@@ -197,6 +199,7 @@ Public Class myqslist
                 Session("qs_kim_coun") = Session("qs_kim_coun") + 1
             End If
         Next
+        If TJ = 1 Then Exit Sub
         If Session("pbjl") = "全级" Then
 
             Session("my_sql") = "SELECT 学号,姓名,性别," & Session("MY_hu_sql") & ",总分,均分,班名,级名,班别 FROM QS where 班别 LIKE '" & Session("nejl") & "%' AND 学年度='" & MY_RQY & "'AND 学期='" & Session("csl") & "'AND 考试类型='" & Session("kgw") & "' ORDER BY 总分 DESC"
@@ -246,6 +249,7 @@ Public Class myqslist
                 TJ = TJ + 1
             End If
         Next
+        If TJ = 1 Then Exit Sub
         Dim MY_CBH As String
         MY_CBH = Session("nejl") & Session("pbjl")
         Session("PBX_XRY") = Trim(DropDownList3.SelectedValue)
@@ -276,6 +280,7 @@ Public Class myqslist
                 TJ = TJ + 1
             End If
         Next
+        If TJ = 1 Then Exit Sub
         Dim MY_CBH As String
         MY_CBH = Session("nejl") & Session("pbjl")
         Session("PBX_XRY") = Trim(DropDownList3.SelectedValue)

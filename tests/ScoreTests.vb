@@ -270,5 +270,9 @@ Public Class ScoreTests
         visitor.PostBack("CheckBoxList1$3", "", Ticks("英语", "物理").ToArray())
         visitor.Get("MYQSLIST.aspx")
         Assert.Equal({"英语", "物理"}, Regex.Matches(visitor.Html, "checked=""checked""[^>]*value=""([^""]+)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray())
+        ' With no subject ticked, no report opens.
+        For Each button As String In {"Button1", "Button2", "Button5", "Button6"}
+            Assert.Equal(200, visitor.Get("MYQSLIST.aspx").Click(button, Ticks().ToArray()).Status)
+        Next
     End Sub
 End Class
