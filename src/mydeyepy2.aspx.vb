@@ -184,8 +184,8 @@ Public Class mydeyepy2
             adors.Close()
 
         Else    '当数据发生更改时, 编辑数据后保存
-            ' Finds the row picked in the grid, using the six values that DataGrid1_ItemCommand
-            ' captured from its cells. If nothing matches, nothing is changed.
+            ' Finds the row shown, using the six values that MY_GRIDLOCA took from its cells. If
+            ' nothing matches, nothing is changed.
             Session("my_sql") = "SELECT * FROM JLSF WHERE 学年度='" & SqlText(Session("PBX_XRY1")) & "'AND 班别='" & SqlText(Session("nejpbj1")) & "' AND 学期='" & SqlText(Session("cs1")) & "' and 姓名='" & SqlText(Session("HU_LOAD_NAME1")) & "' and 学号='" & SqlText(Session("MY_PISF_no1")) & "' AND 日期='" & SqlText(Session("pisf_DATE")) & "'"
             adors.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
@@ -302,7 +302,7 @@ Public Class mydeyepy2
         MYCONN()
 
         ' Uses the same six-value key as the edit branch of SAVE_PI_Click, so it deletes the row
-        ' last picked in the grid.
+        ' shown.
         Session("my_sql") = "SELECT * FROM JLSF WHERE 学年度='" & SqlText(Session("PBX_XRY1")) & "'AND 班别='" & SqlText(Session("nejpbj1")) & "' AND 学期='" & SqlText(Session("cs1")) & "' and 姓名='" & SqlText(Session("HU_LOAD_NAME1")) & "' and 学号='" & SqlText(Session("MY_PISF_no1")) & "' AND 日期='" & SqlText(Session("pisf_DATE")) & "'"
         adors.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
@@ -400,13 +400,21 @@ Public Class mydeyepy2
         Me.DataGrid1.DataBind() ' always call DataBind after you've changed the DataGrid's data source
 
         '根据选取的行，更新数据
-        TextBox1.Text = DataGrid1.Items(Session("recno")).Cells(1).Text
-        TextBox2.Text = DataGrid1.Items(Session("recno")).Cells(4).Text
-        TextBox3.Text = DataGrid1.Items(Session("recno")).Cells(5).Text
-        TextBox4.Text = DataGrid1.Items(Session("recno")).Cells(3).Text
-        TextBox5.Text = DataGrid1.Items(Session("recno")).Cells(6).Text
-        TextBox6.Text = DataGrid1.Items(Session("recno")).Cells(2).Text
-        TextBox7.Text = DataGrid1.Items(Session("recno")).Cells(7).Text
+        ' An empty cell holds &nbsp;, which is not the record's text.
+        TextBox1.Text = Replace(DataGrid1.Items(Session("recno")).Cells(1).Text, "&nbsp;", "")
+        TextBox2.Text = Replace(DataGrid1.Items(Session("recno")).Cells(4).Text, "&nbsp;", "")
+        TextBox3.Text = Replace(DataGrid1.Items(Session("recno")).Cells(5).Text, "&nbsp;", "")
+        TextBox4.Text = Replace(DataGrid1.Items(Session("recno")).Cells(3).Text, "&nbsp;", "")
+        TextBox5.Text = Replace(DataGrid1.Items(Session("recno")).Cells(6).Text, "&nbsp;", "")
+        TextBox6.Text = Replace(DataGrid1.Items(Session("recno")).Cells(2).Text, "&nbsp;", "")
+        TextBox7.Text = Replace(DataGrid1.Items(Session("recno")).Cells(7).Text, "&nbsp;", "")
+        ' Edit and delete act on the record shown here.
+        Session("MY_PISF_no1") = TextBox1.Text
+        Session("cs1") = TextBox2.Text
+        Session("nejpbj1") = TextBox3.Text
+        Session("PBX_XRY1") = TextBox4.Text
+        Session("pisf_DATE") = TextBox5.Text
+        Session("HU_LOAD_NAME1") = TextBox6.Text
 
         ' The boolean column renders as the text "True" or "False", so the comparison is on text.
         If DataGrid1.Items(Session("recno")).Cells(8).Text = "True" Then

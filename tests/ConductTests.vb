@@ -219,13 +219,12 @@ Public Class ConductTests
         Assert.Equal({"打架", "F", "2025.10.8"}, {page.Value("TextBox7"), page.Value("RadioButtonList1"), page.Value("TextBox5")})
         Assert.Equal("ADD_PI EDIT_PI DEL_PI", Actions(page))
 
-        ' 李四's entry is shown, but no row of his is picked: delete and edit leave 张三's picked row alone.
+        ' 李四's entry is shown, with no row of his picked: edit and delete act on it, not on 张三's row picked before.
         page.PostBack("ListBox2", "", "ListBox2", "2004010202  李四")
         Assert.Equal("助人为乐", page.Value("TextBox7"))
-        page.Click("DEL_PI")
         page.Click("EDIT_PI").Click("SAVE_PI", "TextBox7", "改")
-        Assert.Equal("助人为乐,打架", Site.Scalar("SELECT group_concat(记录) FROM (SELECT 记录 FROM JLSF ORDER BY 学号 DESC)"))
-        PickRow(page, 1).Click("DEL_PI")
+        Assert.Equal("改,打架", Site.Scalar("SELECT group_concat(记录) FROM (SELECT 记录 FROM JLSF ORDER BY 学号 DESC)"))
+        page.Click("DEL_PI")
         Assert.Equal("打架", Site.Scalar("SELECT group_concat(记录) FROM JLSF"))
     End Sub
 
