@@ -193,7 +193,6 @@ Public Class listdataQSnewview2
             MYDIVE.RowFilter = " 班别= '" & Session("nejl") + Session("pbjl") & "'"
             u = 1
             mys = 0
-            temp = 0
             For k = 0 To MYDIVE.Count - 1
                 If k > 0 AndAlso temp = Convert.ToDouble(MYDIVE(k)("总分")) Then
                     u = u + 1
@@ -230,7 +229,6 @@ Public Class listdataQSnewview2
         End With
         u = 1
         mys = 0
-        temp = 0
         For k = 0 To myview_comp2.Count - 1
             If k > 0 AndAlso temp = Convert.ToDouble(myview_comp2(k)("总分")) Then
                 u = u + 1
@@ -246,7 +244,6 @@ Public Class listdataQSnewview2
             myview_comp2.RowFilter = " 班别= '" & Session("nejl") + Session("pbjl") & "'"
             u = 1
             mys = 0
-            temp = 0
             For k = 0 To myview_comp2.Count - 1
                 If k > 0 AndAlso temp = Convert.ToDouble(myview_comp2(k)("总分")) Then
                     u = u + 1
