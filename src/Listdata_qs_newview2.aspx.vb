@@ -134,9 +134,12 @@ Public Class listdataQSnewview2
         myadp_comp.SelectCommand = mycomm_comp
         my_dataset = New DataSet("qs")
         Dim myset_comp As New DataSet("qs")
-        myadp.Fill(my_dataset)
-        myadp_comp.Fill(myset_comp)
-        MYCONNSET.Close()
+        Try
+            myadp.Fill(my_dataset)
+            myadp_comp.Fill(myset_comp)
+        Finally
+            MYCONNSET.Close()
+        End Try
 
         my_dataset.Tables("qs").Columns.Add("原总分")
         my_dataset.Tables("qs").Columns.Add("原班名")

@@ -145,8 +145,11 @@ Public Class listdataQSnewview1
         myadp.TableMappings.Add("Table", "qs")
         myadp.SelectCommand = myCmd
         my_dataset = New DataSet("qs")
-        myadp.Fill(my_dataset)
-        MYCONNSET.Close()
+        Try
+            myadp.Fill(my_dataset)
+        Finally
+            MYCONNSET.Close()
+        End Try
         j = 1
         ' Takes two-character names at positions 1, 4, 7 and so on, and adds each as an empty Char
         ' column.
