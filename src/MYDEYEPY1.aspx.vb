@@ -90,10 +90,7 @@ Public Class mydeyepy1
         Call MYCONN()
         '加载班任
         Session("my_sql") = "SELECT * FROM BZN WHERE 学年度='" & SqlText(Session("PBX_XRY")) & "'AND 班别='" & SqlText(Session("nejl")) & SqlText(Session("pbjl")) & "' AND 学期='" & SqlText(Session("csl")) & "'"
-        ' 3 and -1 are the ADO values for a static cursor with an unspecified lock type. Elsewhere
-        ' 3, 3 means static with optimistic locking, which the AddNew, Update and Delete calls
-        ' need.
-        MY_BJN_rs.Open(Session("my_sql"), adoconn, 3, -1)
+        MY_BJN_rs.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
         If MY_BJN_rs.EOF = False Then
             Session("BZN_NAME_TEACHER") = Trim(MY_BJN_rs.Fields("班主任").Value)
         Else
@@ -105,7 +102,7 @@ Public Class mydeyepy1
         '加载学生名单
         Session("my_sql") = "SELECT * FROM HU where 班别='" & SqlText(Session("nejl")) & SqlText(Session("pbjl")) & "' AND (学籍变动= '' OR 学籍变动='入' OR 学籍变动='复') "
         ListBox2.Items.Clear()
-        MY_BJN_rs.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_BJN_rs.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
         ' a redirect under On Error Resume Next does not end the request on Mono).
         If MY_BJN_rs.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
@@ -170,7 +167,7 @@ Public Class mydeyepy1
         ' and False updates the matching row.
         If Session("HU_ADDEDIT") = True Then
             Session("my_sql") = "SELECT * FROM hu_pi"
-            My_RS.Open(Session("my_sql"), adoconn, 3, 3)
+            My_RS.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
             My_RS.AddNew()
             ' Val yields 0 for text that doesn't start with a number and stops at the first
             ' non-numeric character. For example, "12abc" saves 12 and "" saves 0.
@@ -197,7 +194,7 @@ Public Class mydeyepy1
             ' five values the add branch writes, and the load and delete queries must use the same
             ' key.
             Session("my_sql") = "SELECT * FROM hu_pi WHERE 学年度='" & SqlText(Session("PBX_XRY")) & "'AND 班别='" & SqlText(Session("nejl")) & SqlText(Session("pbjl")) & "' AND 学期='" & SqlText(Session("csl")) & "' and 姓名='" & SqlText(Session("HU_LOAD_NAME")) & "' and 学号='" & SqlText(Session("MY_PISF_no")) & "'"
-            My_RS.Open(Session("my_sql"), adoconn, 3, 3)
+            My_RS.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
             ' If no matching row exists, the table is left unchanged.
             If My_RS.EOF = False Then
@@ -252,7 +249,7 @@ Public Class mydeyepy1
         Dim My_RS As New ADODB.Recordset
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM hu_pi WHERE 学年度='" & SqlText(Session("PBX_XRY")) & "'AND 班别='" & SqlText(Session("nejl")) & SqlText(Session("pbjl")) & "' AND 学期='" & SqlText(Session("csl")) & "' and 姓名='" & SqlText(Session("HU_LOAD_NAME")) & "' and 学号='" & SqlText(Session("MY_PISF_no")) & "'"
-        My_RS.Open(Session("my_sql"), adoconn, 3, 3)
+        My_RS.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         ' An existing record allows edit and delete. Without one, only add is allowed.
         If My_RS.EOF = False Then
             TextBox1.Text = My_RS.Fields("德育量化").Value
@@ -284,7 +281,7 @@ Public Class mydeyepy1
         Dim My_RS As New ADODB.Recordset
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM hu_pi WHERE 学年度='" & SqlText(Session("PBX_XRY")) & "'AND 班别='" & SqlText(Session("nejl")) & SqlText(Session("pbjl")) & "' AND 学期='" & SqlText(Session("csl")) & "' and 姓名='" & SqlText(Session("HU_LOAD_NAME")) & "' and 学号='" & SqlText(Session("MY_PISF_no")) & "'"
-        My_RS.Open(Session("my_sql"), adoconn, 3, 3)
+        My_RS.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If My_RS.EOF = False Then
             ' The deleted row is written back to the table with Update.
             My_RS.Delete()
@@ -341,7 +338,7 @@ Public Class mydeyepy1
         ' The phrase library is filtered by the category text set by the clicked link.
         Session("my_sql") = "SELECT * FROM pisf where 类型='" & MY_PISF_MEM & "'"
         ListBox1.Items.Clear()
-        MY_BJN_rs.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_BJN_rs.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If MY_BJN_rs.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         Do Until MY_BJN_rs.EOF
             ListBox1.Items.Add(Trim(MY_BJN_rs.Fields("词汇").Value))

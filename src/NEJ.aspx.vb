@@ -52,8 +52,7 @@ Public Class WEBNEJ
         Session("my_sql") = "SELECT * FROM nej"
         Me.ListBox1.Items.Clear()
         MYCONN()
-        ' 3, 3 are adOpenStatic and adLockOptimistic, needed for AddNew, Update and Delete.
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
         ' a redirect under On Error Resume Next does not end the request on Mono).
         If MY_HU.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
@@ -80,7 +79,7 @@ Public Class WEBNEJ
         MYCONN()
         ' Single quotes are doubled so the name cannot end the SQL string literal.
         Session("my_sql") = "SELECT * FROM NEJ where 年级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If Not MY_HU.EOF Then
             Me.TextBox1.Text = MY_HU.Fields("年级").Value
 
@@ -123,7 +122,7 @@ Public Class WEBNEJ
 
 
         Session("my_sql") = "SELECT * FROM NEJ"
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         MY_HU.AddNew()
         ' The full trimmed text is stored.
         MY_HU.Fields("年级").Value = Trim(Me.TextBox1.Text)
@@ -140,7 +139,7 @@ Public Class WEBNEJ
         Dim MY_HU As New ADODB.Recordset
         MYCONN()
         Session("my_sql") = "SELECT * FROM NEJ where 年级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If Not MY_HU.EOF Then
             MY_HU.Fields("年级").Value = Trim(Me.TextBox1.Text)
             MY_HU.Update()
@@ -157,7 +156,7 @@ Public Class WEBNEJ
         Session("HU_LOAD_NAME") = Me.ListBox1.SelectedValue
         MYCONN()
         Session("my_sql") = "SELECT * FROM NEJ where 年级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If Not MY_HU.EOF Then
 
             ' 1 is adAffectCurrent: only the first matching row is deleted.

@@ -53,9 +53,7 @@ Public Class WEBPBJ
         Session("my_sql") = "SELECT * FROM PBJ"
         Me.ListBox1.Items.Clear()
         MYCONN()
-        ' 3, 3 are adOpenStatic and adLockOptimistic, which let the recordset add, change and
-        ' delete rows.
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
         ' a redirect under On Error Resume Next does not end the request on Mono).
         If MY_HU.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
@@ -82,7 +80,7 @@ Public Class WEBPBJ
         MYCONN()
         ' Doubling single quotes keeps the name inside the SQL string literal.
         Session("my_sql") = "SELECT * FROM PBJ where 班级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If Not MY_HU.EOF Then
             Me.TextBox1.Text = MY_HU.Fields("班级").Value
 
@@ -126,7 +124,7 @@ Public Class WEBPBJ
 
         MY_HU = New ADODB.Recordset
         Session("my_sql") = "SELECT * FROM PBJ"
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         MY_HU.AddNew()
         ' Only the first four characters of the trimmed text are stored: " 2023A1 " is saved as
         ' "2023".
@@ -143,7 +141,7 @@ Public Class WEBPBJ
         Dim MY_HU As New ADODB.Recordset
         MYCONN()
         Session("my_sql") = "SELECT * FROM PBJ where 班级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If Not MY_HU.EOF Then
             MY_HU.Fields("班级").Value = Trim(Me.TextBox1.Text)
             MY_HU.Update()
@@ -160,7 +158,7 @@ Public Class WEBPBJ
         Session("HU_LOAD_NAME") = Me.ListBox1.SelectedValue
         MYCONN()
         Session("my_sql") = "SELECT * FROM PBJ where 班级='" & Replace(Trim(Session("HU_LOAD_NAME")), "'", "''") & "'"
-        MY_HU.Open(Session("my_sql"), adoconn, 3, 3)
+        MY_HU.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If Not MY_HU.EOF Then
 
             ' 1 is adAffectCurrent, so only the first row with this name is removed.

@@ -43,7 +43,7 @@ Public Class WEBKIM
         Session.Item("my_sql") = "SELECT * FROM kim"
         ListBox1.Items.Clear()
         Call MYCONN()
-        My_rst.Open(Session.Item("my_sql"), adoconn, 3, 3)
+        My_rst.Open(Session.Item("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
         ' a redirect under On Error Resume Next does not end the request on Mono).
         If My_rst.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
@@ -65,7 +65,7 @@ Public Class WEBKIM
         Dim My_rst As New ADODB.Recordset
         Call MYCONN()
         Session.Item("my_sql") = "SELECT * FROM kim where 科目='" & Replace(Trim(Session.Item("HU_LOAD_NAME")), "'", "''") & "'"
-        My_rst.Open(Session.Item("my_sql"), adoconn, 3, 3)
+        My_rst.Open(Session.Item("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If My_rst.EOF = False Then
             TextBox1.Text = My_rst.Fields("科目").Value
         End If
@@ -108,7 +108,7 @@ Public Class WEBKIM
         Err.Clear()
         Call MYCONN()
         Session.Item("my_sql") = "SELECT * FROM kim "
-        My_rst.Open(Session.Item("my_sql"), adoconn, 3, 3)
+        My_rst.Open(Session.Item("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         My_rst.AddNew()
         My_rst.Fields("科目").Value = Mid(Trim(TextBox1.Text), 1, 2)
         My_rst.Update()
@@ -136,7 +136,7 @@ Public Class WEBKIM
         Dim My_rst As New ADODB.Recordset
         Call MYCONN()
         Session.Item("my_sql") = "SELECT * FROM kim where 科目='" & Replace(Trim(Session.Item("HU_LOAD_NAME")), "'", "''") & "'"
-        My_rst.Open(Session.Item("my_sql"), adoconn, 3, 3)
+        My_rst.Open(Session.Item("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If My_rst.EOF = False Then
             My_rst.Fields("科目").Value = Trim(TextBox1.Text)
             My_rst.Update()
@@ -167,7 +167,7 @@ Public Class WEBKIM
         Session.Item("HU_LOAD_NAME") = ListBox1.SelectedValue
         Call MYCONN()
         Session.Item("my_sql") = "SELECT * FROM kim where 科目='" & Replace(Trim(Session.Item("HU_LOAD_NAME")), "'", "''") & "'"
-        My_rst.Open(Session.Item("my_sql"), adoconn, 3, 3)
+        My_rst.Open(Session.Item("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If My_rst.EOF = False Then
             My_rst.Delete()
             My_rst.Update()

@@ -118,9 +118,7 @@ Public Class WEBQS1
         Call MYCONN()
         ' Each value has its single quotes doubled so it stays inside its string literal.
         sql_txt = "SELECT * FROM qs WHERE 学号='" & Replace(txh, "'", "''") & "'AND 姓名='" & Replace(txm, "'", "''") & "' AND 学年度='" & Replace(txnd, "'", "''") & "'AND 班别='" & Replace(tzzj, "'", "''") & "' AND 学期='" & Replace(txq, "'", "''") & "' AND 考试类型='" & Replace(tlx, "'", "''") & "'"
-        ' 2 and 3 are the ADO adOpenDynamic cursor and adLockOptimistic lock, which let rst.Update
-        ' write the change back.
-        rst.Open(sql_txt, adoconn, 2, 3)
+        rst.Open(sql_txt, adoconn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
         If Not rst.EOF Then
             ' The score column to update is named by Session("kim"). Nothing is written when no
             ' row matches, but editing still moves on.

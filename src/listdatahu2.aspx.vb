@@ -124,7 +124,7 @@ Public Class listdatahu2
         ' row is shown.
         Session("my_sql") = "SELECT * FROM HU WHERE 学号='" & SqlText(Session("MY_PISF_no")) & "' AND (学籍变动= '' OR 学籍变动='入' OR 学籍变动='复') AND 姓名='" & SqlText(Trim(Session("HU_LOAD_NAME"))) & "'"
         Call MYCONN()
-        my_rs.Open(Session("my_sql"), adoconn, 3, 3)
+        my_rs.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
         ' a redirect under On Error Resume Next does not end the request on Mono).
         If my_rs.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub

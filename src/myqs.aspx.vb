@@ -68,7 +68,7 @@ Public Class myqs
         Session("kim") = Trim(DropDownList6.SelectedValue)
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM BZN WHERE 学年度='" & Session("PBX_XRY") & "'AND 班别='" & Session("nejl") & Session("pbjl") & "' AND 学期='" & Session("csl") & "'"
-        restemp.Open(Session("my_sql"), adoconn, 3)
+        restemp.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic)
         If Not restemp.EOF Then
             Session("BZN_NAME_TEACHER") = Trim(restemp.Fields("班主任").Value)
         Else
@@ -78,7 +78,7 @@ Public Class myqs
         Dim II As Integer
         II = 1
         Session("my_sql") = "SELECT * FROM kim"
-        restemp.Open(Session("my_sql"), adoconn, 3, 3)
+        restemp.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
         ' a redirect under On Error Resume Next does not end the request on Mono).
         If restemp.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
@@ -100,7 +100,7 @@ Public Class myqs
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM qs WHERE 学年度='" & Session("PBX_XRY") & "'AND 班别='" & Session("nejl") & Session("pbjl") & "' AND 学期='" & Session("csl") & "' AND 考试类型='" & Session("kgw") & "'"
 
-        restemp1.Open(Session("my_sql"), adoconn, 3)
+        restemp1.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic)
         If Not restemp1.EOF Then
             restemp1.Close()
             adoconn.Close()
@@ -113,11 +113,11 @@ Public Class myqs
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM qs"
         Mcmdtemp.CommandText = Session("my_sql")
-        Mcmdtemp.CommandType = 1
+        Mcmdtemp.CommandType = ADODB.CommandTypeEnum.adCmdText
         Mcmdtemp.ActiveConnection = adoconn
-        restemp.Open(Mcmdtemp, , 2, 3)
+        restemp.Open(Mcmdtemp, , ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
         orderkscj = "SELECT * FROM hu where 班别='" & Session("nejl") & Session("pbjl") & "' AND (学籍变动=' ' OR 学籍变动='入' OR 学籍变动='复')" & cOrder
-        restemp1.Open(orderkscj, adoconn, 3)
+        restemp1.Open(orderkscj, adoconn, ADODB.CursorTypeEnum.adOpenStatic)
         If restemp1.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While Not restemp1.EOF
             restemp.AddNew()
@@ -188,7 +188,7 @@ Public Class myqs
         Call MYCONN()
         Session("my_sql") = "SELECT * FROM nej"
         DropDownList1.Items.Clear()
-        restemp.Open(Session("my_sql"), adoconn, 3, 3)
+        restemp.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If restemp.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While Not restemp.EOF
             DropDownList1.Items.Add(Trim(restemp.Fields("年级").Value))
@@ -197,7 +197,7 @@ Public Class myqs
         restemp.Close()
         Session("my_sql") = "SELECT * FROM pbj"
         DropDownList2.Items.Clear()
-        restemp.Open(Session("my_sql"), adoconn, 3, 3)
+        restemp.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If restemp.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While Not restemp.EOF
             DropDownList2.Items.Add(Trim(restemp.Fields("班级").Value))
@@ -206,7 +206,7 @@ Public Class myqs
         restemp.Close()
         Session("my_sql") = "SELECT * FROM kim"
         DropDownList6.Items.Clear()
-        restemp.Open(Session("my_sql"), adoconn, 3, 3)
+        restemp.Open(Session("my_sql"), adoconn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
         If restemp.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         While Not restemp.EOF
             DropDownList6.Items.Add(Trim(restemp.Fields("科目").Value))
