@@ -86,7 +86,7 @@ Public Class listdataLJSNEW3
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
-        If CBool(Session("HU_LOAD_NAME") = "") Or CBool(Session("MY_PISF_no") = "") Then
+        If Session("HU_LOAD_NAME") = "" Or Session("MY_PISF_no") = "" Then
             Response.Write("对不起,你可能是非法用户,不能直接运行本页。或者你已关闭主页窗口,请重新运行 INDEX.ASPX 登陆主页")
             ' Response.End stops the request, so nothing after this is rendered.
             Response.End()
@@ -222,7 +222,7 @@ Public Class listdataLJSNEW3
         Dim my_ds As DataSet
         Dim my_adapter2 As New OleDbDataAdapter()
         Dim conn As New OleDbConnection(connid)
-        Dim cmd As New OleDbCommand(CStr(Session("my_sql")), conn)
+        Dim cmd As New OleDbCommand(Session("my_sql"), conn)
         cmd.CommandType = CommandType.Text
         Try
             conn.Open()

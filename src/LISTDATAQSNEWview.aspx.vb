@@ -129,7 +129,7 @@ Public Class listdataQSnewview
     Private Sub my_conndata_qs_BAK()
         On Error Resume Next
         Dim MYCOM As New OleDb.OleDbCommand(Session("my_sql"), MYCONNSET)
-        Dim myiii As Integer, mytot As Double, myyy As Integer, myjili As Integer, myresult1 As Integer, I_jiming As Integer, I_banming As Integer
+        Dim myiii As Integer, mytot As Double, myyy As Integer, myjili As Integer, I_jiming As Integer
         Dim oldcc As Double
         MYCOM.CommandType = CommandType.Text
         MYCONNSET.Open()
@@ -140,7 +140,6 @@ Public Class listdataQSnewview
 
         MYCONNSET.Close()
         Dim MY_oreder As String
-        Dim MY_comp As Integer
         For mytot = 0 To my_dataset.Tables("qs").Rows.Count - 1
             Dim myxxx As Double
             myxxx = 0 : myyy = 0
@@ -164,12 +163,10 @@ Public Class listdataQSnewview
         Dim MYCC As Integer           '排名使用的计数器 如果有并列 会跳过排名
         MYCC = 1
         I_jiming = 0
-        I_banming = 0
         oldcc = 0
         For myiii = 0 To MYDIVE.Count - 1
             If oldcc = MYDIVE.Item(myiii).Item("总分") Then
                 MYCC = MYCC + 1
-                I_jiming = I_jiming
             Else
                 I_jiming = I_jiming + MYCC
                 MYCC = 1
@@ -182,12 +179,10 @@ Public Class listdataQSnewview
             MYDIVE.RowFilter = " 班别= '" & Session("nejl") & Session("pbjl") & "'"
             MYCC = 1
             I_jiming = 0
-            I_banming = 0
             oldcc = 0
             For myiii = 0 To MYDIVE.Count - 1
                 If oldcc = MYDIVE.Item(myiii).Item("总分") Then
                     MYCC = MYCC + 1
-                    I_jiming = I_jiming
                 Else
                     I_jiming = I_jiming + MYCC
                     MYCC = 1
@@ -238,7 +233,7 @@ Public Class listdataQSnewview
     Private Sub my_conndata_qs()
         On Error Resume Next
         Dim MYCOM As New OleDb.OleDbCommand(Session("my_sql"), MYCONNSET)
-        Dim myiii As Integer, mytot As Double, myyy As Integer, myjili As Integer, myresult1 As Integer, I_jiming As Integer, I_banming As Integer
+        Dim myiii As Integer, mytot As Double, myyy As Integer, myjili As Integer, I_jiming As Integer
         Dim oldcc As Double
         MYCOM.CommandType = CommandType.Text
         MYCONNSET.Open()
@@ -348,14 +343,12 @@ Public Class listdataQSnewview
         Dim MYCC As Integer           '排名使用的计数器 如果有并列 会跳过排名
         MYCC = 1
         I_jiming = 0
-        I_banming = 0
         oldcc = 0
         ' Competition ranking on the view sorted by 总分 descending: tied totals share a rank and
         ' the next distinct total skips ahead. Example: 300, 280, 280, 250 rank 1, 2, 2, 4.
         For myiii = 0 To MYDIVE.Count - 1
             If myiii > 0 AndAlso oldcc = MYDIVE.Item(myiii).Item("总分") Then
                 MYCC = MYCC + 1
-                I_jiming = I_jiming
             Else
                 I_jiming = I_jiming + MYCC
                 MYCC = 1
@@ -371,12 +364,10 @@ Public Class listdataQSnewview
             MYDIVE.RowFilter = " 班别= '" & Session("nejl") & Session("pbjl") & "'"
             MYCC = 1
             I_jiming = 0
-            I_banming = 0
             oldcc = 0
             For myiii = 0 To MYDIVE.Count - 1
                 If myiii > 0 AndAlso oldcc = MYDIVE.Item(myiii).Item("总分") Then
                     MYCC = MYCC + 1
-                    I_jiming = I_jiming
                 Else
                     I_jiming = I_jiming + MYCC
                     MYCC = 1

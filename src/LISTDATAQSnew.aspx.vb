@@ -73,7 +73,6 @@ Public Class listdataQSnew
             ' Ranks skip after a tie: scores 90, 90, 85 give 1, 1, 3.
             If Co > 0 AndAlso Tx = mmk("总分") Then
                 JS = JS + 1
-                NN = NN
             Else
                 ' NN jumps by the size of the tie group just closed, so after two tied rows at
                 ' rank 1 the next rank is 1 + 2 = 3.

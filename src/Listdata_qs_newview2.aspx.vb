@@ -43,8 +43,8 @@ Public Class listdataQSnewview2
     Private Sub MYLOAD_PAGE()
 
         On Error Resume Next
-        Dim DT1 As DataTable, MR1 As DataRow
-        Dim I As Integer, K As Integer, Ti As Integer, myview As DataView
+        Dim DT1 As DataTable
+        Dim I As Integer
         DT1 = my_dataset.Tables("qs").Clone
         ' A page past the last one (the size or the rows changed) shows the last page.
         If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
@@ -60,7 +60,6 @@ Public Class listdataQSnewview2
         Next I
         DataGrid1.DataSource = DT1
         DataGrid1.DataBind()
-        Label3.Text = ""
         Label3.Text = "级排名范围:" & Session("MYLISTGKFKIM1") & "第 " & Session("currentpage").ToString & "页 / 共 " & pagecount.ToString & "页(共有 " & Str(I_COUN) & "  人)"
 
     End Sub
@@ -120,9 +119,9 @@ Public Class listdataQSnewview2
     Private Sub my_conndata_qs()
         Dim mycomm As New OleDbCommand(Session("my_sql"), MYCONNSET), mycomm_comp As New OleDbCommand(Session("my_sql_COMP"), MYCONNSET)
         Dim myadp_comp As New OleDbDataAdapter()
-        Dim n As Integer, k As Integer, kc As Integer, rq2 As String, rq3 As String, zf As Double, myview_comp As DataView
-        Dim u As Integer, sql_txt As String, dt1 As DataTable, my_order_by As String
-        Dim temp, temp2 As Double, mys As Integer, ss, ss2 As String
+        Dim n As Integer, k As Integer, kc As Integer, zf As Double
+        Dim u As Integer, dt1 As DataTable, my_order_by As String
+        Dim temp As Double, mys As Integer, ss, ss2 As String
 
         mycomm.CommandType = CommandType.Text
         mycomm_comp.CommandType = CommandType.Text
@@ -169,8 +168,7 @@ Public Class listdataQSnewview2
             If kc > 0 Then my_dataset.Tables("qs").Rows(n)("均分") = Math.Round(zf / kc, 2)
         Next n
         MYDIVE = New DataView
-        myview_comp = MYDIVE
-        With myview_comp
+        With MYDIVE
             .Table = my_dataset.Tables("qs")
             .AllowDelete = False
             .AllowEdit = True
@@ -222,8 +220,7 @@ Public Class listdataQSnewview2
         Dim myview_comp2 As New DataView
         ' Ranks for the earlier results are computed on their own view, so they do not depend on
         ' the current ranking.
-        myview_comp = myview_comp2
-        With myview_comp
+        With myview_comp2
             .Table = myset_comp.Tables("qs")
             .AllowDelete = False
             .AllowEdit = True
@@ -300,8 +297,7 @@ Public Class listdataQSnewview2
         Next k
 
         MYDIVE = New DataView
-        myview_comp = MYDIVE
-        With myview_comp
+        With MYDIVE
             .Table = dt1
             .AllowDelete = False
             .AllowEdit = True

@@ -100,9 +100,7 @@ Public Class WEBQS1
         Dim txh As String
         Dim ka As Double
         Dim txm, tzzj, txnd, txq, tlx, sql_txt As String
-        Dim siva As TextBox
-        siva = CType(e.Item.Cells(1).Controls(0), TextBox)
-        ka = Convert.ToDouble(siva.Text)
+        ka = Convert.ToDouble(CType(e.Item.Cells(1).Controls(0), TextBox).Text)
         ' An empty score or one that is no number writes nothing; the row stays open, as on cancel.
         If Err.Number <> 0 Then
             DataGrid1_CancelCommand(source, e)
