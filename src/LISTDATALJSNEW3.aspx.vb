@@ -101,7 +101,7 @@ Public Class listdataLJSNEW3
         ' A failing line is skipped and the next one still runs. A null column or a value missing
         ' from a list leaves that control as it was.
         On Error Resume Next
-        Dim your_recordset As New ADODB.Recordset
+        Dim my_rs As New ADODB.Recordset
 
         ' The boxes are cleared first, so a skipped assignment or an unmatched record shows empty
         ' boxes.
@@ -128,40 +128,40 @@ Public Class listdataLJSNEW3
         Session("my_sql") = "SELECT * FROM LJS WHERE 学号='" & SqlText(Session("MY_PISF_no")) & "' AND (学籍变动= '' OR 学籍变动='入' OR 学籍变动='复') AND 姓名='" & SqlText(Trim(Session("HU_LOAD_NAME"))) & "'"
         MYCONN()
 
-        your_recordset.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        my_rs.Open(Session("my_sql"), adoconn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
         ' A query that fails to open goes to the error page, as a failed connection does (Exit Sub, for
         ' a redirect under On Error Resume Next does not end the request on Mono).
-        If your_recordset.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
+        If my_rs.State = ADODB.ObjectStateEnum.adStateClosed Then Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
         ' Only the first matching row is shown.
-        If Not your_recordset.EOF Then
-            HUTEXT1.Text = your_recordset.Fields.Item("学号").Value
-            HUTEXT2.Text = your_recordset.Fields.Item("统编号").Value
-            HUTEXT3.Text = your_recordset.Fields.Item("姓名").Value
-            HUTEXT4.Text = your_recordset.Fields.Item("出生").Value
+        If Not my_rs.EOF Then
+            HUTEXT1.Text = my_rs.Fields.Item("学号").Value
+            HUTEXT2.Text = my_rs.Fields.Item("统编号").Value
+            HUTEXT3.Text = my_rs.Fields.Item("姓名").Value
+            HUTEXT4.Text = my_rs.Fields.Item("出生").Value
             ' Str puts a leading space before a non-negative number, so 18 shows as " 18".
-            HUTEXT5.Text = Str(your_recordset.Fields.Item("年龄").Value)
-            HUTEXT6.Text = your_recordset.Fields.Item("籍贯").Value
-            HUTEXT7.Text = your_recordset.Fields.Item("入学时间").Value
-            HUTEXT8.Text = your_recordset.Fields.Item("家长姓名").Value
-            HUTEXT9.Text = your_recordset.Fields.Item("家庭地址").Value
-            HUTEXT10.Text = your_recordset.Fields.Item("电话").Value
-            HUTEXT11.Text = your_recordset.Fields.Item("家庭详址").Value
-            HUTEXT12.Text = Trim(your_recordset.Fields.Item("毕业去向").Value)
-            HUTEXT13.Text = your_recordset.Fields.Item("去向地方").Value
-            HUTEXT14.Text = your_recordset.Fields.Item("政治面貌").Value
-            hutext15.Text = your_recordset.Fields.Item("班别").Value
-            HUTEXT16.Text = your_recordset.Fields.Item("民族").Value
+            HUTEXT5.Text = Str(my_rs.Fields.Item("年龄").Value)
+            HUTEXT6.Text = my_rs.Fields.Item("籍贯").Value
+            HUTEXT7.Text = my_rs.Fields.Item("入学时间").Value
+            HUTEXT8.Text = my_rs.Fields.Item("家长姓名").Value
+            HUTEXT9.Text = my_rs.Fields.Item("家庭地址").Value
+            HUTEXT10.Text = my_rs.Fields.Item("电话").Value
+            HUTEXT11.Text = my_rs.Fields.Item("家庭详址").Value
+            HUTEXT12.Text = Trim(my_rs.Fields.Item("毕业去向").Value)
+            HUTEXT13.Text = my_rs.Fields.Item("去向地方").Value
+            HUTEXT14.Text = my_rs.Fields.Item("政治面貌").Value
+            hutext15.Text = my_rs.Fields.Item("班别").Value
+            HUTEXT16.Text = my_rs.Fields.Item("民族").Value
             ' SelectedValue throws if the value is not in the list. The error is skipped and the
             ' earlier selection stays.
-            HUList1.SelectedValue = Trim(your_recordset.Fields.Item("入学方式").Value)
-            HUList2.SelectedValue = Trim(your_recordset.Fields.Item("户口所在地").Value)
-            HUList3.SelectedValue = Trim(your_recordset.Fields.Item("家长职业").Value)
-            Textbox1.Text = Trim(your_recordset.Fields.Item("毕业类别").Value)
-            Textbox2.Text = your_recordset.Fields.Item("届别").Value
+            HUList1.SelectedValue = Trim(my_rs.Fields.Item("入学方式").Value)
+            HUList2.SelectedValue = Trim(my_rs.Fields.Item("户口所在地").Value)
+            HUList3.SelectedValue = Trim(my_rs.Fields.Item("家长职业").Value)
+            Textbox1.Text = Trim(my_rs.Fields.Item("毕业类别").Value)
+            Textbox2.Text = my_rs.Fields.Item("届别").Value
 
-            hubList1.SelectedValue = Trim(your_recordset.Fields.Item("性别").Value)
+            hubList1.SelectedValue = Trim(my_rs.Fields.Item("性别").Value)
         End If
-        your_recordset.Close()
+        my_rs.Close()
         adoconn.Close()
         Label1.Text = Session("HU_LOAD_NAME") & "毕业生学籍查询表"
         ' The grid stays hidden until one of the three link buttons fills it.
@@ -220,7 +220,7 @@ Public Class listdataLJSNEW3
         Label28.Visible = True
         DataGrid1.Visible = True
         Dim my_ds As DataSet
-        Dim my_adapter2 As New OleDbDataAdapter()
+        Dim my_adapter As New OleDbDataAdapter()
         Dim conn As New OleDbConnection(connid)
         Dim cmd As New OleDbCommand(Session("my_sql"), conn)
         cmd.CommandType = CommandType.Text
@@ -228,11 +228,11 @@ Public Class listdataLJSNEW3
             conn.Open()
             ' The default result table "Table" is renamed "qs", and DataMember below must use the
             ' same name.
-            my_adapter2.TableMappings.Add("Table", "qs")
-            my_adapter2.SelectCommand = cmd
+            my_adapter.TableMappings.Add("Table", "qs")
+            my_adapter.SelectCommand = cmd
             my_ds = New DataSet("qs")
-            my_adapter2.Fill(my_ds)
-        Catch eADOConn As Exception
+            my_adapter.Fill(my_ds)
+        Catch ex As Exception
             conn.Close()
             ' The message is set before leaving for the error page. The redirect ends the request,
             ' so the binding below never runs with an empty my_ds.

@@ -65,13 +65,13 @@ Public Class listdataQSnewview
         End If
         Dim kk As Integer
         For kk = Session("recno") To MAXDD - 1
-            MY_TABLE.ImportRow(MYDIVE(kk).Row)
+            MY_TABLE.ImportRow(MYVIEW(kk).Row)
         Next
         DataGrid1.DataSource = MY_TABLE
         DataGrid1.DataBind()
         Label3.Text = "级排名范围:" & Session("MYLISTGKFKIM1") & "第 " & Session("currentpage").ToString & "页 / 共 " & pagecount.ToString & "页(共有 " & Str(I_COUN) & "  人)"
     End Sub
-    Dim MYDIVE As DataView
+    Dim MYVIEW As DataView
     Private Sub LinkButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkButton5.Click
         Response.Redirect("MYQSLIST.aspx")
     End Sub
@@ -139,7 +139,7 @@ Public Class listdataQSnewview
         myadp.Fill(my_dataset)
 
         MYCONNSET.Close()
-        Dim MY_oreder As String
+        Dim MY_order As String
         For mytot = 0 To my_dataset.Tables("qs").Rows.Count - 1
             Dim myxxx As Double
             myxxx = 0 : myyy = 0
@@ -152,8 +152,8 @@ Public Class listdataQSnewview
             If myyy > 0 Then my_dataset.Tables("qs").Rows(mytot).Item("均分") = Math.Round(myxxx / myyy, 2)
 
         Next
-        MYDIVE = New DataView
-        With MYDIVE
+        MYVIEW = New DataView
+        With MYVIEW
             .Table = my_dataset.Tables("qs")
             .AllowDelete = False
             .AllowEdit = True
@@ -164,58 +164,58 @@ Public Class listdataQSnewview
         MYCC = 1
         I_jiming = 0
         oldcc = 0
-        For myiii = 0 To MYDIVE.Count - 1
-            If oldcc = MYDIVE.Item(myiii).Item("总分") Then
+        For myiii = 0 To MYVIEW.Count - 1
+            If oldcc = MYVIEW.Item(myiii).Item("总分") Then
                 MYCC = MYCC + 1
             Else
                 I_jiming = I_jiming + MYCC
                 MYCC = 1
             End If
-            MYDIVE.Item(myiii).Item("级名") = I_jiming
-            oldcc = MYDIVE.Item(myiii).Item("总分")
+            MYVIEW.Item(myiii).Item("级名") = I_jiming
+            oldcc = MYVIEW.Item(myiii).Item("总分")
 
         Next
         If Session("pbjl") <> "全级" Then
-            MYDIVE.RowFilter = " 班别= '" & Session("nejl") & Session("pbjl") & "'"
+            MYVIEW.RowFilter = " 班别= '" & Session("nejl") & Session("pbjl") & "'"
             MYCC = 1
             I_jiming = 0
             oldcc = 0
-            For myiii = 0 To MYDIVE.Count - 1
-                If oldcc = MYDIVE.Item(myiii).Item("总分") Then
+            For myiii = 0 To MYVIEW.Count - 1
+                If oldcc = MYVIEW.Item(myiii).Item("总分") Then
                     MYCC = MYCC + 1
                 Else
                     I_jiming = I_jiming + MYCC
                     MYCC = 1
                 End If
-                MYDIVE.Item(myiii).Item("班名") = I_jiming
-                oldcc = MYDIVE.Item(myiii).Item("总分")
+                MYVIEW.Item(myiii).Item("班名") = I_jiming
+                oldcc = MYVIEW.Item(myiii).Item("总分")
             Next
         End If
 
         Select Case RadioButtonList1.SelectedValue
             Case "学号"
-                MY_oreder = "学号"
+                MY_order = "学号"
             Case "总分"
-                MY_oreder = "总分 DESC"
+                MY_order = "总分 DESC"
         End Select
 
         Dim mymytable As DataTable
         mymytable = my_dataset.Tables("qs").Clone
-        For myiii = 0 To MYDIVE.Count - 1
-            mymytable.ImportRow(MYDIVE(myiii).Row)
+        For myiii = 0 To MYVIEW.Count - 1
+            mymytable.ImportRow(MYVIEW(myiii).Row)
         Next
-        MYDIVE = New DataView
-        With MYDIVE
+        MYVIEW = New DataView
+        With MYVIEW
             .Table = mymytable
             .AllowDelete = False
             .AllowEdit = True
             .AllowNew = False
-            .Sort = MY_oreder
+            .Sort = MY_order
         End With
 
 
         pagesize = TextBox1.Text
-        maxrec = MYDIVE.Count
+        maxrec = MYVIEW.Count
         I_COUN = maxrec
         pagecount = maxrec \ pagesize
         If pagecount < 1 Then pagecount = 1
@@ -244,7 +244,7 @@ Public Class listdataQSnewview
 
         MYCONNSET.Close()
         If Err.Number <> 0 Then ADOCONNERRCHAR = "远程数据库或主机已关闭；或者网络不通；或者数据库未设置完全共享。" : Response.Redirect("ADOCONNERR.ASPX") : Exit Sub
-        Dim MY_oreder As String
+        Dim MY_order As String
         Dim mytot1, mytot2, mytot3, mytot4 As Double
         Dim myyy1 As Integer
         mytot1 = 0 : mytot2 = 0 : mytot3 = 0 : mytot4 = 0
@@ -331,8 +331,8 @@ Public Class listdataQSnewview
             Next
 
         End If
-        MYDIVE = New DataView
-        With MYDIVE
+        MYVIEW = New DataView
+        With MYVIEW
             .Table = my_dataset.Tables("qs")
             .AllowDelete = False
             .AllowEdit = True
@@ -346,42 +346,42 @@ Public Class listdataQSnewview
         oldcc = 0
         ' Competition ranking on the view sorted by 总分 descending: tied totals share a rank and
         ' the next distinct total skips ahead. Example: 300, 280, 280, 250 rank 1, 2, 2, 4.
-        For myiii = 0 To MYDIVE.Count - 1
-            If myiii > 0 AndAlso oldcc = MYDIVE.Item(myiii).Item("总分") Then
+        For myiii = 0 To MYVIEW.Count - 1
+            If myiii > 0 AndAlso oldcc = MYVIEW.Item(myiii).Item("总分") Then
                 MYCC = MYCC + 1
             Else
                 I_jiming = I_jiming + MYCC
                 MYCC = 1
             End If
-            MYDIVE.Item(myiii).Item("级名") = I_jiming
-            oldcc = MYDIVE.Item(myiii).Item("总分")
+            MYVIEW.Item(myiii).Item("级名") = I_jiming
+            oldcc = MYVIEW.Item(myiii).Item("总分")
 
         Next
         ' The grade rank above is taken over every loaded row. Only after that does the filter
         ' narrow the view to one class, so 班名 counts within the class while each row keeps its
         ' grade rank.
         If Session("pbjl") <> "全级" Then
-            MYDIVE.RowFilter = " 班别= '" & Session("nejl") & Session("pbjl") & "'"
+            MYVIEW.RowFilter = " 班别= '" & Session("nejl") & Session("pbjl") & "'"
             MYCC = 1
             I_jiming = 0
             oldcc = 0
-            For myiii = 0 To MYDIVE.Count - 1
-                If myiii > 0 AndAlso oldcc = MYDIVE.Item(myiii).Item("总分") Then
+            For myiii = 0 To MYVIEW.Count - 1
+                If myiii > 0 AndAlso oldcc = MYVIEW.Item(myiii).Item("总分") Then
                     MYCC = MYCC + 1
                 Else
                     I_jiming = I_jiming + MYCC
                     MYCC = 1
                 End If
-                MYDIVE.Item(myiii).Item("班名") = I_jiming
-                oldcc = MYDIVE.Item(myiii).Item("总分")
+                MYVIEW.Item(myiii).Item("班名") = I_jiming
+                oldcc = MYVIEW.Item(myiii).Item("总分")
             Next
         End If
 
         Select Case RadioButtonList1.SelectedValue
             Case "学号"
-                MY_oreder = "学号"
+                MY_order = "学号"
             Case "总分", "标准分"
-                MY_oreder = "总分 DESC"
+                MY_order = "总分 DESC"
         End Select
 
         Dim mymytable As DataTable
@@ -389,23 +389,23 @@ Public Class listdataQSnewview
         ' Only the rows the filtered view exposes are copied, so a class selection lists only that
         ' class. The copy is then sorted by the chosen order without touching the ranks already
         ' stored.
-        For myiii = 0 To MYDIVE.Count - 1
-            mymytable.ImportRow(MYDIVE(myiii).Row)
+        For myiii = 0 To MYVIEW.Count - 1
+            mymytable.ImportRow(MYVIEW(myiii).Row)
         Next
-        MYDIVE = New DataView
-        With MYDIVE
+        MYVIEW = New DataView
+        With MYVIEW
             .Table = mymytable
             .AllowDelete = False
             .AllowEdit = True
             .AllowNew = False
-            .Sort = MY_oreder
+            .Sort = MY_order
         End With
 
 
         ' Posted form data is loaded after Page_Init, so on a postback this reads the size the
         ' user entered, not the 30 set there; a size below 1 or no number keeps the 30.
         If Val(TextBox1.Text) >= 1 Then pagesize = Val(TextBox1.Text) Else TextBox1.Text = pagesize
-        maxrec = MYDIVE.Count
+        maxrec = MYVIEW.Count
         I_COUN = maxrec
         ' The page count is maxrec / pagesize rounded up, with a minimum of 1. Example: 65 rows at
         ' 30 per page give 2, then 3 for the remainder. Both 0 and 20 rows give 1.

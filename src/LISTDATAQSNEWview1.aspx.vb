@@ -32,7 +32,7 @@ Public Class listdataQSnewview1
 
     Dim MYCONNSET As New OleDb.OleDbConnection(connid)
     Dim pagesize, pagecount, maxrec As Integer
-    Dim MYDIVE As New DataView
+    Dim MYVIEW As New DataView
 
     Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
         'Put user code to initialize the page here
@@ -60,9 +60,9 @@ Public Class listdataQSnewview1
     Private Sub MYLOAD_PAGE()
         On Error Resume Next
         Dim Counter As Integer
-        Dim tableiew As DataTable
+        Dim pagetable As DataTable
         ' Clone copies the columns only; the current page's rows are imported below.
-        tableiew = my_dataset.Tables("qs").Clone
+        pagetable = my_dataset.Tables("qs").Clone
         Dim m As Integer
 
         ' A page past the last one (the size or the rows changed) shows the last page.
@@ -75,9 +75,9 @@ Public Class listdataQSnewview1
             m = pagesize * Session("currentpage")
         End If
         For Counter = Session("recno") To m - 1
-            tableiew.ImportRow(MYDIVE.Item(Counter).Row)
+            pagetable.ImportRow(MYVIEW.Item(Counter).Row)
         Next
-        DataGrid1.DataSource = tableiew
+        DataGrid1.DataSource = pagetable
         DataGrid1.DataBind()
         Label3.Text = "第 " & (Session("currentpage")).ToString() & "页 / 共 " & pagecount.ToString & "页" & "(共有 " & Str(I_COUN) & "  人" & ")"
 
@@ -158,8 +158,8 @@ Public Class listdataQSnewview1
             my_dataset.Tables("qs").Columns.Add(mystr, System.Type.GetType("System.Char"))
             j = j + 3
         Loop
-        MYDIVE = New Data.DataView
-        With MYDIVE
+        MYVIEW = New Data.DataView
+        With MYVIEW
             .Table = my_dataset.Tables("qs")
             .AllowDelete = False
             .AllowEdit = True
@@ -168,7 +168,7 @@ Public Class listdataQSnewview1
 
         ' A size below 1 or no number keeps the 30 set in Init.
         If Val(TextBox1.Text) >= 1 Then pagesize = Val(TextBox1.Text) Else TextBox1.Text = pagesize
-        maxrec = MYDIVE.Count
+        maxrec = MYVIEW.Count
         I_COUN = maxrec
         ' Rounds up: 65 records at 30 per page gives 2, plus 1 for the remainder, so 3 pages.
         ' Fewer than 30 records gives 1 page.

@@ -48,7 +48,7 @@ Public Class listdataQSnew
     Private Sub connecttodata()
         '这个过程负责连接数据库
         Dim sqlComm As New OleDb.OleDbCommand(Session("my_sql"), MYCONNSET) '创建并实例化Command对象
-        Dim Tx As Double
+        Dim oldtotal As Double
         Dim Co, NN As Integer
         Dim JS As Integer
         sqlComm.CommandType = CommandType.Text    '设置命令
@@ -68,10 +68,10 @@ Public Class listdataQSnew
         NN = 0
 
         For Co = 0 To my_dataset.Tables("qs").Rows.Count - 1
-            Dim mmk As DataRow = my_dataset.Tables("qs").Rows(Co)
+            Dim myrow As DataRow = my_dataset.Tables("qs").Rows(Co)
             ' Ties are found only against the previous row, so rows must arrive sorted by 总分.
             ' Ranks skip after a tie: scores 90, 90, 85 give 1, 1, 3.
-            If Co > 0 AndAlso Tx = mmk("总分") Then
+            If Co > 0 AndAlso oldtotal = myrow("总分") Then
                 JS = JS + 1
             Else
                 ' NN jumps by the size of the tie group just closed, so after two tied rows at
@@ -82,8 +82,8 @@ Public Class listdataQSnew
 
             ' The rank goes into the 班名 column of the in-memory table, which replaces the class
             ' name shown in the grid.
-            mmk("班名") = NN
-            Tx = mmk("总分")
+            myrow("班名") = NN
+            oldtotal = myrow("总分")
         Next
 
         ' The page size comes from the posted text box, so the user can change it; a size below 1
@@ -104,23 +104,23 @@ Public Class listdataQSnew
     Private Sub MYLOAD_PAGE()
         On Error Resume Next
 
-        Dim mkg As DataTable = my_dataset.Tables("qs").Clone
+        Dim pagetable As DataTable = my_dataset.Tables("qs").Clone
         ' A page past the last one (the size or the rows changed) shows the last page.
         If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         '显示当前页和转到当前页来
-        Dim Iflg As Integer
+        Dim lastrow As Integer
         ' The last page runs to maxrec because it may be short. Other pages end at pagesize ×
         ' page, so page 2 with size 5 shows rows 5 to 9.
         If Session("currentpage") = pagecount Then
-            Iflg = maxrec
+            lastrow = maxrec
         Else
-            Iflg = pagesize * Session("currentpage")
+            lastrow = pagesize * Session("currentpage")
         End If
         Dim i_go As Integer
-        For i_go = Session("recno") To Iflg - 1
-            mkg.ImportRow(my_dataset.Tables("qs").Rows(i_go))
+        For i_go = Session("recno") To lastrow - 1
+            pagetable.ImportRow(my_dataset.Tables("qs").Rows(i_go))
         Next
-        DataGrid1.DataSource = mkg
+        DataGrid1.DataSource = pagetable
         DataGrid1.DataBind()
         Label3.Text = "第 " + Session("currentpage").ToString + " 页 / 共 " + pagecount.ToString + "页" + "(共有 " + Str(I_COUN) + "  人)"
     End Sub

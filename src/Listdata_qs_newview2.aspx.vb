@@ -56,7 +56,7 @@ Public Class listdataQSnewview2
         ' Copies only rows recno to IT - 1. On the last page IT is maxrec, so a short final page
         ' does not overrun.
         For I = Session("recno") To IT - 1
-            DT1.ImportRow(MYDIVE(I).Row)
+            DT1.ImportRow(MYVIEW(I).Row)
         Next I
         DataGrid1.DataSource = DT1
         DataGrid1.DataBind()
@@ -114,7 +114,7 @@ Public Class listdataQSnewview2
         MYLOAD_PAGE()
     End Sub
 
-    Dim MYDIVE As DataView
+    Dim MYVIEW As DataView
 
     Private Sub my_conndata_qs()
         Dim mycomm As New OleDbCommand(Session("my_sql"), MYCONNSET), mycomm_comp As New OleDbCommand(Session("my_sql_COMP"), MYCONNSET)
@@ -167,8 +167,8 @@ Public Class listdataQSnewview2
             my_dataset.Tables("qs").Rows(n)("总分") = zf
             If kc > 0 Then my_dataset.Tables("qs").Rows(n)("均分") = Math.Round(zf / kc, 2)
         Next n
-        MYDIVE = New DataView
-        With MYDIVE
+        MYVIEW = New DataView
+        With MYVIEW
             .Table = my_dataset.Tables("qs")
             .AllowDelete = False
             .AllowEdit = True
@@ -180,29 +180,29 @@ Public Class listdataQSnewview2
         ' Competition ranking over the view sorted by total. Tied totals share a rank and the next
         ' distinct total skips ahead, so totals 90, 90, 85 get ranks 1, 1, 3. The rank is written
         ' through the view into the underlying row.
-        For k = 0 To MYDIVE.Count - 1
-            If k > 0 AndAlso temp = Convert.ToDouble(MYDIVE(k)("总分")) Then
+        For k = 0 To MYVIEW.Count - 1
+            If k > 0 AndAlso temp = Convert.ToDouble(MYVIEW(k)("总分")) Then
                 u = u + 1
             Else
                 mys = mys + u
                 u = 1
             End If
-            MYDIVE(k)("级名") = mys
-            temp = Convert.ToDouble(MYDIVE(k)("总分"))
+            MYVIEW(k)("级名") = mys
+            temp = Convert.ToDouble(MYVIEW(k)("总分"))
         Next
         If Session("pbjl") <> "全级" Then
-            MYDIVE.RowFilter = " 班别= '" & Session("nejl") + Session("pbjl") & "'"
+            MYVIEW.RowFilter = " 班别= '" & Session("nejl") + Session("pbjl") & "'"
             u = 1
             mys = 0
-            For k = 0 To MYDIVE.Count - 1
-                If k > 0 AndAlso temp = Convert.ToDouble(MYDIVE(k)("总分")) Then
+            For k = 0 To MYVIEW.Count - 1
+                If k > 0 AndAlso temp = Convert.ToDouble(MYVIEW(k)("总分")) Then
                     u = u + 1
                 Else
                     mys = mys + u
                     u = 1
                 End If
-                MYDIVE(k)("班名") = mys
-                temp = Convert.ToDouble(MYDIVE(k)("总分"))
+                MYVIEW(k)("班名") = mys
+                temp = Convert.ToDouble(MYVIEW(k)("总分"))
             Next
         End If
         '对比成绩，生成辅助集
@@ -258,20 +258,20 @@ Public Class listdataQSnewview2
 
 
         '搜索辅助集，核对学号姓名，插入成绩
-        For k = 0 To MYDIVE.Count - 1
-            ss = MYDIVE(k)("学号")
-            ss2 = MYDIVE(k)("姓名")
+        For k = 0 To MYVIEW.Count - 1
+            ss = MYVIEW(k)("学号")
+            ss2 = MYVIEW(k)("姓名")
             For u = 0 To myview_comp2.Count() - 1
                 ' A student matches only when both number and name agree, and only the first match
                 ' is used. Unmatched students keep the three earlier-result columns empty.
                 If myview_comp2(u)("学号") = ss And myview_comp2(u)("姓名") = ss2 Then
-                    MYDIVE(k)("原总分") = Convert.ToString(myview_comp2(u)("总分"))
-                    MYDIVE(k)("原班名") = Convert.ToString(myview_comp2(u)("班名"))
-                    MYDIVE(k)("原级名") = Convert.ToString(myview_comp2(u)("级名"))
+                    MYVIEW(k)("原总分") = Convert.ToString(myview_comp2(u)("总分"))
+                    MYVIEW(k)("原班名") = Convert.ToString(myview_comp2(u)("班名"))
+                    MYVIEW(k)("原级名") = Convert.ToString(myview_comp2(u)("级名"))
                     ' Earlier grade rank minus current grade rank, so a positive number means the
                     ' student moved up. Earlier rank 12 and current rank 5 give 7.
-                    n = myview_comp2(u)("级名") - MYDIVE(k)("级名")
-                    MYDIVE(k)("级名次比较") = n
+                    n = myview_comp2(u)("级名") - MYVIEW(k)("级名")
+                    MYVIEW(k)("级名次比较") = n
                     n = 0
                     Exit For
                 End If
@@ -290,14 +290,14 @@ Public Class listdataQSnewview2
         End Select
 
         dt1 = my_dataset.Tables("qs").Clone
-        ' MYDIVE still carries the class filter when one was set, so only that class's rows are
+        ' MYVIEW still carries the class filter when one was set, so only that class's rows are
         ' copied, in descending-total order.
-        For k = 0 To MYDIVE.Count - 1
-            dt1.ImportRow(MYDIVE(k).Row)
+        For k = 0 To MYVIEW.Count - 1
+            dt1.ImportRow(MYVIEW(k).Row)
         Next k
 
-        MYDIVE = New DataView
-        With MYDIVE
+        MYVIEW = New DataView
+        With MYVIEW
             .Table = dt1
             .AllowDelete = False
             .AllowEdit = True
@@ -308,7 +308,7 @@ Public Class listdataQSnewview2
         ' Page_Init sets 30 before posted values load, so a size the user typed in TextBox1 takes
         ' effect here; a size below 1 or no number keeps the 30.
         If Val(Me.TextBox1.Text) >= 1 Then pagesize = Val(Me.TextBox1.Text) Else Me.TextBox1.Text = pagesize
-        maxrec = MYDIVE.Count
+        maxrec = MYVIEW.Count
         I_COUN = maxrec
         ' Ceiling division with a minimum of one page. With 65 rows and 30 per page this gives 2 +
         ' 1 = 3 pages. With 0 rows it gives 1 page.

@@ -66,22 +66,22 @@ Public Class mydeyepy
     Private Sub MY_LOAD()
         On Error Resume Next
         Dim mym_rst As ADODB.Recordset
-        Dim mymyi, myinj As Int32
-        Dim mykssna As Int32
+        Dim myi, mymonth As Int32
+        Dim myyear As Int32
 
-        mykssna = Date.Now.Year
-        myinj = Date.Now.Month
+        myyear = Date.Now.Year
+        mymonth = Date.Now.Month
         ' In months 3 to 7 of year Y the list starts at (Y-1)--Y; in all other months it starts at
         ' Y--(Y+1).
-        If myinj > 2 And myinj < 8 Then
-            mykssna = Date.Now.Year - 1
+        If mymonth > 2 And mymonth < 8 Then
+            myyear = Date.Now.Year - 1
         Else
-            mykssna = Date.Now.Year
+            myyear = Date.Now.Year
         End If
-        For mymyi = mykssna To 1960 Step -1
+        For myi = myyear To 1960 Step -1
             ' Str leaves a leading space on positive numbers, hence Trim; 2023 gives "2023--2024".
             ' The list runs down to 1960--1961.
-            DropDownList3.Items.Add(Trim(Str(mymyi)) & "--" & Trim(Str(mymyi + 1)))
+            DropDownList3.Items.Add(Trim(Str(myi)) & "--" & Trim(Str(myi + 1)))
         Next
         mym_rst = New ADODB.Recordset
         Call MYCONN()

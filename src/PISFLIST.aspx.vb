@@ -87,22 +87,22 @@ Public Class PISFLIST
 
     Private Sub MYLOAD_PAGE()
         On Error Resume Next
-        Dim line, dropcount As Integer
-        Dim Sourcetable As DataTable
-        Sourcetable = my_dataset.Tables("qs").Clone
+        Dim line, lastrow As Integer
+        Dim pagetable As DataTable
+        pagetable = my_dataset.Tables("qs").Clone
         ' A page past the last one (the size or the rows changed) shows the last page.
         If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         If Session("currentpage") = pagecount Then
-            dropcount = maxrec
+            lastrow = maxrec
         Else
-            dropcount = pagesize * Session("currentpage")
+            lastrow = pagesize * Session("currentpage")
         End If
-        For line = Session("recno") To dropcount - 1
-            Sourcetable.ImportRow(my_dataset.Tables("qs").Rows(line))
+        For line = Session("recno") To lastrow - 1
+            pagetable.ImportRow(my_dataset.Tables("qs").Rows(line))
         Next
 
         With DataGrid1
-            .DataSource = Sourcetable
+            .DataSource = pagetable
             .DataBind()
             Label3.Text = "第 " & Session("currentpage").ToString() & "页 / 共 " & pagecount.ToString() & "页(共有 " & Str(I_COUN) & "  人)"
         End With

@@ -98,9 +98,9 @@ Public Class WEBQS1
         On Error Resume Next
         Dim rst As ADODB.Recordset
         Dim txh As String
-        Dim ka As Double
+        Dim score As Double
         Dim txm, tzzj, txnd, txq, tlx, sql_txt As String
-        ka = Convert.ToDouble(CType(e.Item.Cells(1).Controls(0), TextBox).Text)
+        score = Convert.ToDouble(CType(e.Item.Cells(1).Controls(0), TextBox).Text)
         ' An empty score or one that is no number writes nothing; the row stays open, as on cancel.
         If Err.Number <> 0 Then
             DataGrid1_CancelCommand(source, e)
@@ -120,7 +120,7 @@ Public Class WEBQS1
         If Not rst.EOF Then
             ' The score column to update is named by Session("kim"). Nothing is written when no
             ' row matches, but editing still moves on.
-            rst.Fields(Session("kim")).Value = ka
+            rst.Fields(Session("kim")).Value = score
             rst.Update()
         End If
         rst.Close()

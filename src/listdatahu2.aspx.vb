@@ -204,11 +204,11 @@ Public Class listdatahu2
         DataGrid1.Visible = True
         Dim DS As DataSet
         Dim objAdapter As New OleDbDataAdapter
-        Dim MY_CONNan As New OleDbConnection(connid)
-        Dim objCommand As New OleDbCommand(Session("my_sql"), MY_CONNan)
+        Dim objConnection As New OleDbConnection(connid)
+        Dim objCommand As New OleDbCommand(Session("my_sql"), objConnection)
         objCommand.CommandType = CommandType.Text
         Try
-            MY_CONNan.Open()
+            objConnection.Open()
             ' Maps the first result table to "qs" whatever the query, so the DataMember "qs" below
             ' fits all three queries.
             objAdapter.TableMappings.Add("Table", "qs")
@@ -216,7 +216,7 @@ Public Class listdatahu2
             DS = New DataSet("qs")
             objAdapter.Fill(DS)
         Catch err As Exception
-            MY_CONNan.Close()
+            objConnection.Close()
             ADOCONNERRCHAR = "远程数据库或主机已关闭；或者网络不通；或者数据库未设置完全共享。"
             ' The redirect ends the request, so the binding below never runs with an unfilled
             ' DataSet.
@@ -225,7 +225,7 @@ Public Class listdatahu2
 
         ' Closed here on success. The failure path closes the connection in the Catch before
         ' redirecting.
-        MY_CONNan.Close()
+        objConnection.Close()
         Me.DataGrid1.DataSource = DS
         Me.DataGrid1.DataMember = "qs"
         Me.DataGrid1.DataBind()
