@@ -108,16 +108,16 @@ Public Class listdataQSnew
         ' A page past the last one (the size or the rows changed) shows the last page.
         If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         '显示当前页和转到当前页来
-        Dim lastrow As Integer
+        Dim endrow As Integer
         ' The last page runs to maxrec because it may be short. Other pages end at pagesize ×
         ' page, so page 2 with size 5 shows rows 5 to 9.
         If Session("currentpage") = pagecount Then
-            lastrow = maxrec
+            endrow = maxrec
         Else
-            lastrow = pagesize * Session("currentpage")
+            endrow = pagesize * Session("currentpage")
         End If
         Dim i_go As Integer
-        For i_go = Session("recno") To lastrow - 1
+        For i_go = Session("recno") To endrow - 1
             pagetable.ImportRow(my_dataset.Tables("qs").Rows(i_go))
         Next
         DataGrid1.DataSource = pagetable

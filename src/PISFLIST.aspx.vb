@@ -87,17 +87,17 @@ Public Class PISFLIST
 
     Private Sub MYLOAD_PAGE()
         On Error Resume Next
-        Dim line, lastrow As Integer
+        Dim line, endrow As Integer
         Dim pagetable As DataTable
         pagetable = my_dataset.Tables("qs").Clone
         ' A page past the last one (the size or the rows changed) shows the last page.
         If Session("currentpage") > pagecount Then Session("currentpage") = pagecount : Session("recno") = pagesize * (pagecount - 1)
         If Session("currentpage") = pagecount Then
-            lastrow = maxrec
+            endrow = maxrec
         Else
-            lastrow = pagesize * Session("currentpage")
+            endrow = pagesize * Session("currentpage")
         End If
-        For line = Session("recno") To lastrow - 1
+        For line = Session("recno") To endrow - 1
             pagetable.ImportRow(my_dataset.Tables("qs").Rows(line))
         Next
 
